@@ -1,0 +1,80 @@
+Partial Public Class GEAnalysis
+#Region "Class members"
+
+    Private Const HiddenSheetName As String = "ge_me_hidden"
+    Private Const HorizontalRatings As String = "Horizontal Ratings"
+    Private Const HorizontalWeights As String = "Horizontal Weights"
+    Private Const VerticalRatings As String = "Vertical Ratings"
+    Private Const VerticalWeights As String = "Vertical Weights"
+    Private Const MarketSizes As String = "Market sizes"
+    Private Const RowsBetween As Integer = 3
+
+    ''' <summary>
+    ''' Calls through these Object fields are late-bound, so member names and argument types are
+    ''' checked only at run time, not at compile time.
+    ''' </summary>
+    Private xlApp As Object
+#Disable Warning IDE1006 ' Naming Styles
+    Dim wb As Object 'The workbook must be declared as an object in order to work with different office versions
+    Private wbOrig As Object
+#Enable Warning IDE1006 ' Naming Styles
+    Private wks As Object
+    Private wks_Hidden As Object
+    Private range As Object
+    Private iItems As Integer
+    Private iHorFactors As Integer
+    Private iVerFactors As Integer
+    Private iWeights As Integer
+
+    ''' <summary>
+    ''' Being a Structure, assigning one CellRanges to another copies the fields, but each field
+    ''' holds a reference, so both copies point at the same range objects.
+    ''' </summary>
+    Structure CellRanges
+        Public wS_Brands As Object
+
+        Public wS_Attributes As Object
+
+        Public wS_vWeights As Object
+        Public wS_vRatings As Object
+        Public wS_vRatings_Title As Object
+        Public wS_vRatings_Extension As Object '* Ratings extension due to additional inputted values
+
+        Public wS_hWeights As Object
+        Public wS_hRatingsHeader As Object
+        Public wS_HRatings As Object
+        Public wS_hRatingsTitle As Object
+        Public wS_hRatingsExtension As Object '* Ratings extension due to additional inputted values
+
+        Public wS_ConfirmAttribute As Object
+
+        Public wS_Values As Object
+        Public wS_Weight As Object
+        Public wS_DataOutput As Object
+
+        Public headerWeights As Object
+
+        Public wS_MarketSizes As Object
+
+    End Structure
+
+    ''' <summary>
+    ''' Held in fields, so single members can be assigned in place without copying the structure
+    ''' back.
+    ''' </summary>
+    Dim cellRng As New CellRanges
+    Dim SelcellRng As New CellRanges
+
+    Dim iRow As Integer
+    Dim iCol As Integer
+    Dim rngMemory As Object
+    Dim iRowH As Integer
+    Dim iColH As Integer
+#End Region 'Class members
+
+#Region "New Template Members"
+    Private frmSimpleTmpl As frmGESimpleTemplate
+    Private frmIATmpl As frmGEInteractiveTemplate
+#End Region 'New Template Members
+
+End Class

@@ -1,0 +1,22 @@
+Option Explicit On
+Option Strict On
+
+Imports System
+
+
+Public Class frmGEAnalysis
+
+    Public WriteOnly Property DisableSavingChoice() As Boolean
+        Set(ByVal bv As Boolean)
+            ' True disables the save checkbox.
+            chk_SaveChoice.Enabled = Not bv
+        End Set
+    End Property
+
+
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        Dim oInstall As InstallInfo = New InstallInfo
+        ' The help file is resolved from the install path at load time.
+        Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) + "MExl.chm"
+    End Sub
+End Class
