@@ -1,0 +1,83 @@
+Imports System.Windows.Forms
+
+' The add-in's jobs open modal dialogs and message boxes; these tests answer them the way a user
+' would, from a WinForms timer that ticks inside the dialog's message loop.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class UiDriver
+    Implements IDisposable
+
+    Private ReadOnly _answers As New List(Of Func(Of Form, Boolean))
+    Private ReadOnly _timer As New Timer With {.Interval = 150}
+    Private ReadOnly _handled As New HashSet(Of Form)
+    ''' <summary>Texts of the message boxes that were answered, in order.</summary>
+    Public ReadOnly Messages As New List(Of String)
+
+    Public Sub New()
+        AddHandler _timer.Tick, AddressOf Tick
+        _timer.Start()
+    End Sub
+
+    ''' <summary>Queues an answer for the next open form of type T.</summary>
+    Public Sub Answer(Of T As Form)(ByVal act As Action(Of T))
+        _answers.Add(Function(f As Form)
+                         If TypeOf f Is T Then act(DirectCast(f, T)) : Return True
+                         Return False
+                     End Function)
+    End Sub
+
+    ''' <summary>Queues a click on the button captioned <paramref name="button"/> of the next message box.</summary>
+    Public Sub AnswerMessage(Optional ByVal button As String = "OK")
+        _answers.Add(Function(f As Form)
+                         If Not f.GetType().FullName.Contains("MessageBox") Then Return False
+                         Messages.Add(String.Join(" ", AllControls(f).OfType(Of Label).Select(Function(l) l.Text)) & " " & MessageText(f))
+                         Dim b = AllControls(f).OfType(Of Button).First(Function(x) x.Text.Replace("&", "") = button)
+                         b.PerformClick()
+                         Return True
+                     End Function)
+    End Sub
+
+    ''' <summary>Queues an answer for the next open form whose type name is <paramref name="typeName"/>.</summary>
+    Public Sub AnswerNamed(ByVal typeName As String, ByVal act As Action(Of Form))
+        _answers.Add(Function(f As Form)
+                         If f.GetType().Name <> typeName Then Return False
+                         act(f) : Return True
+                     End Function)
+    End Sub
+
+    Public ReadOnly Property Pending As Integer
+        Get
+            Return _answers.Count
+        End Get
+    End Property
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f.Visible OrElse _handled.Contains(f) OrElse _answers.Count = 0 Then Continue For
+            If _answers(0)(f) Then
+                _handled.Add(f)
+                _answers.RemoveAt(0)
+            End If
+        Next
+    End Sub
+
+    Public Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    ''' <summary>Finds a control of the form by its Name.</summary>
+    Public Shared Function Find(Of T As Control)(ByVal f As Control, ByVal name As String) As T
+        Return AllControls(f).OfType(Of T).First(Function(x) x.Name = name)
+    End Function
+
+    Private Shared Function MessageText(ByVal f As Form) As String
+        Dim fi = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If fi Is Nothing Then Return ""
+        Return CStr(fi.GetValue(f))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _timer.Stop()
+        _timer.Dispose()
+    End Sub
+End Class
