@@ -92,7 +92,8 @@ Public Class InstallInfo
         ElseIf AssemblyPath.StartsWith("file:///") Then
             ' CodeBase uses forward slashes. These are kept, and the Windows file APIs accept them
             ' mixed with backslashes.
-            AssemblyPath = AssemblyPath.Remove(0, 8)
+            ' On Unix the path itself starts with the third "/", which stays.
+            AssemblyPath = AssemblyPath.Remove(0, If(IO.Path.DirectorySeparatorChar = "/"c, 7, 8))
         End If
 
         ' Now back up to previous folder

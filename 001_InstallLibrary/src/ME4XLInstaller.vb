@@ -129,6 +129,7 @@ Imports Microsoft.Win32
         Loop While (Not success)
 
         ' Perform ME4XL installer
+        success = False
         Do
             ' Runs from the assembly folder, not from the target folder.
             Dim myProcess As New Diagnostics.Process

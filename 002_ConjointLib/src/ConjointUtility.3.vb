@@ -29,8 +29,8 @@ Partial Public Class ConjointUtility
     ''' values are still written.
     ''' </summary>
     Public Shared Function WriteStudyDesignOrdering( _
-            ByVal applicationObject, ByVal sheet, ByVal study As StudyDesign, ByVal maxLevels As Integer, _
-            ByVal startingRow As Integer, ByVal writeToHidden As Boolean, ByVal designRange) As Object
+            ByVal applicationObject As Object, ByVal sheet As Object, ByVal study As StudyDesign, ByVal maxLevels As Integer, _
+            ByVal startingRow As Integer, ByVal writeToHidden As Boolean, ByVal designRange As Object) As Object
         ''*****************************************************************************
         ''
         ''Purpose: create Excel output into given sheet to represent the given

@@ -36,6 +36,26 @@ Public Class StudyDesign
 
 #End Region
 
+#Region "Ordering codes"
+
+    ''' <summary>
+    ''' The ordering of an attribute's levels. Only the sign counts: negative is Decreasing,
+    ''' positive Increasing, zero Unordered. The raw value goes into the design spec.
+    ''' </summary>
+    Public Enum ORD As Integer
+        DECREASING = -1
+        NONE = 0
+        INCREASING = 1
+    End Enum
+
+    Public Enum OrderingCode As Integer
+        Decreasing = -1
+        Unordered = 0
+        Increasing = 1
+    End Enum
+
+#End Region
+
 #Region "Attributes and Levels"
 
     Public Function getNumAttributes() As Integer

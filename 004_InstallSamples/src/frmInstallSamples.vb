@@ -57,6 +57,13 @@ Public Class frmInstallSamples
 
         Dim args() As String = GetCommandLineArgs()
 
+        ' /cplicloc: only copy the licence location, then end before the window is shown.
+        If Array.IndexOf(args, "/cplicloc") >= 0 Then
+            CopyLicenseLocation()
+            Me.Close()
+            Exit Sub
+        End If
+
         Label1.Text = "Marketing Engineering comes with several data files, and interactive spreadsheets.  Please select a location for these files."
 
         'Set some convenient default paths
@@ -67,7 +74,7 @@ Public Class frmInstallSamples
             myRegKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\explorer\Shell Folders", False)
 
             If Not (IsNothing(myRegKey)) Then
-                commondocs = myRegKey.GetValue("Common Documents")
+                commondocs = myRegKey.GetValue("Common Documents", commondocs)
             End If
         Catch ex As Exception
             commondocs = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
@@ -83,6 +90,33 @@ Public Class frmInstallSamples
             MessageBox.Show("This software's menu will not appear on any copies of Excel that are already open.  Please restart Excel for full functionality.", "Alert", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' The add-in writes the licence file's location under HKCU and starts this program elevated with
+    ''' /cplicloc, because the licence code reads the location from HKLM.
+    ''' </summary>
+    Private Sub CopyLicenseLocation()
+        Try
+            Dim userKey As RegistryKey = Registry.CurrentUser.OpenSubKey(InstallInfo.GetRegPath(), False)
+            If IsNothing(userKey) Then
+                Trace.WriteLine("IS:CLL00100:  No HKCU\" & InstallInfo.GetRegPath() & " key, nothing to copy.")
+                Exit Sub
+            End If
+            Dim licLoc As Object = userKey.GetValue(InstallInfo.cstrLicenseLocation, Nothing)
+            userKey.Close()
+            If IsNothing(licLoc) Then
+                Trace.WriteLine("IS:CLL00200:  No " & InstallInfo.cstrLicenseLocation & " value, nothing to copy.")
+                Exit Sub
+            End If
+
+            Dim machineKey As RegistryKey = Registry.LocalMachine.CreateSubKey(InstallInfo.GetRegPath())
+            machineKey.SetValue(InstallInfo.cstrLicenseLocation, licLoc)
+            machineKey.Close()
+            Trace.WriteLine("IS:CLL00300:  copied " & CStr(licLoc) & " to HKLM\" & InstallInfo.GetRegPath() & InstallInfo.cstrLicenseLocation)
+        Catch ex As Exception
+            Trace.WriteLine("IS:CLL00400:  " & ex.Message)
+        End Try
     End Sub
 
 #End Region
@@ -143,13 +177,10 @@ Public Class frmInstallSamples
 
         'Once all that other lot of code above was executed, it's time to extract all the installing files to the desired location.
 
-        'Copy the self-extracting archive into the target directory
-        File.Copy(InstallInfo.GetPath() + "mymedir.exe", dir + "mymedir.exe", True)
-
         ' True ends the loop, either after a run or on Cancel; Retry sets it False to run again.
         Dim retry As Boolean = False
 
-        'Run the self-extracting archive in the target directory, offering a retry if it fails.
+        'Copy the self-extracting archive into the target directory and run it there, offering a retry if either fails.
         Do
             Dim myProcess As New System.Diagnostics.Process
             myProcess.StartInfo.FileName = dir + "mymedir.exe"
@@ -159,6 +190,7 @@ Public Class frmInstallSamples
             myProcess.StartInfo.UseShellExecute = False
             myProcess.StartInfo.CreateNoWindow = True
             Try
+                File.Copy(InstallInfo.GetPath() + "mymedir.exe", dir + "mymedir.exe", True)
                 myProcess.Start()
                 ' The archive is deleted only after it exits, whatever its exit code.
                 myProcess.WaitForExit()
