@@ -125,7 +125,7 @@ Partial Public Class CLVAnalysis
     '============================================================
     Private Function AddChartSegments() As String
 
-        Dim sChartName As String, xlChartSheet, xlSeries, i As Integer
+        Dim sChartName As String, xlChartSheet, xlSeries As Object, i As Integer
 
         ' Create a Chart Sheet '
         xlChartSheet = xlApp.Charts.Add

@@ -37,9 +37,10 @@ Partial Public Class Cluster
             Next col
         Next row
         For col = 0 To cols
-            ' Example: total 6, totalsq 14, rows 3 gives (14 - 36/3) / 2 = 1. With rows = 1 the
-            ' Double division by zero yields NaN or Infinity, not an exception.
-            variance(col) = (totalsq(col) - total(col) * total(col) / rows) / (rows - 1)
+            ' rows is the last row index, so rows + 1 values were summed. Example: total 6, totalsq
+            ' 14, rows 2 gives (14 - 36/3) / 2 = 1. With rows = 0 the Double division by zero yields
+            ' NaN or Infinity, not an exception.
+            variance(col) = (totalsq(col) - total(col) * total(col) / (rows + 1)) / rows
         Next
     End Sub
 

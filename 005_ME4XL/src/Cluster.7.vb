@@ -141,8 +141,9 @@ Partial Public Class Cluster
             mySheetHidden.Cells(3, 1).Value = DefaultDiscriminationRange
             mySheetHidden.Cells(3, 2).Value = "''" & mySheetDiscrimination.Name & "'!" & mySheetDiscrimination.Range(myDiscriminationRange.Offset(2, 0), myDiscriminationRange.Offset(2 + formTemplate.numSubjects.Value, discriminatorsCount)).Address
 
+            ' Both stored ranges include the id column B.
             mySheetHidden.Cells(4, 1).Value = RowLabelsColumn
-            mySheetHidden.Cells(4, 2).Value = 0
+            mySheetHidden.Cells(4, 2).Value = 1
         End If
 
         Trace.WriteLine("    Modified worksheet" & Now.ToString("H:mm:ss:ffff"))

@@ -241,6 +241,12 @@ Partial Public Class Cluster
 
         FileOpen(1, theDiagFile, OpenMode.Input, OpenAccess.Read)
         dateCreated = FileDateTime(theDiagFile)
+        Dim row As Integer = 0
+        Do Until EOF(1)
+            applicationObject.ActiveWorkbook.Sheets("factordia").Range("A1").Offset(row, 0).Value = LineInput(1)
+            row = row + 1
+        Loop
+        FileClose(1)
         applicationObject.ActiveWorkbook.ActiveSheet.Columns("A:A").Select()
 
         ' ConsecutiveDelimiter treats each run of spaces as one separator.

@@ -80,6 +80,7 @@ Partial Public Class Connect
 
             Try
                 strLogLocation = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
+                System.IO.Directory.CreateDirectory(strLogLocation)
             Catch ex As Exception
                 strLogLocation = ""
             End Try

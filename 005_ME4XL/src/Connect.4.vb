@@ -122,7 +122,7 @@ Partial Public Class Connect
                         applicationObject.ActiveWorkbook.Worksheets("Positioning Chart Data").Cells(1, 10) = "New " & applicationObject.ActiveChart.SeriesCollection(myArg1).Name
                         newPositionX = applicationObject.ActiveWorkbook.Worksheets("Positioning Chart Data").Cells(i - 1, 2).Value
                         applicationObject.ActiveWorkbook.Worksheets("Positioning Chart Data").Cells(1, 11) = newPositionX
-                        newPositionY = applicationObject.ActiveWorkbook.Worksheets("Positioning Chart Data").Cells(i - 1, 2).Value
+                        newPositionY = applicationObject.ActiveWorkbook.Worksheets("Positioning Chart Data").Cells(i - 1, 3).Value
                         applicationObject.ActiveWorkbook.Worksheets("Positioning Chart Data").Cells(1, 12) = newPositionY
                         Trace.WriteLine("            ... and we're done with the magic series")
                         Trace.Flush()
@@ -292,7 +292,7 @@ Partial Public Class Connect
             Else
                 applicationObject.ActiveWorkbook.Worksheets("Positioning Chart Data").Cells(7, 6).Value = "sharepref"
             End If
-            If myForm.CloseAction = frmPositioningView.UserAction.OK Then
+            If myForm.CloseAction = frmPositioningView.ClosingType.AddingNewChart Then
                 Dim chartPositioning As New Positioning
                 Dim myReturn As Integer
                 ' I6 = 3 is passed on as 3. Any other value is passed as 1.

@@ -87,7 +87,7 @@ Partial Public Class Connect
             Return 1 / InnerProducts(bestrow, pidx) / denom
         End If
     End Function
-    Private Sub dolphinHelpCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub dolphinHelpCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles dolphinHelpCommandBarButton.Click
         Trace.WriteLine("    Handling Dolphin Click")
         Trace.Flush()
         Dim code As InstallInfo = New InstallInfo()
@@ -107,7 +107,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub helpCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub helpCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles helpCommandBarButton.Click
         Trace.WriteLine("    Handling right-menu help click")
         Trace.Flush()
         Dim navigator As HelpNavigator = HelpNavigator.TableOfContents
@@ -124,7 +124,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub valraRoAboutButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub valraRoAboutButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles valraRoAboutButton.Click
         Dim valraRoAbout As New frmAboutValraRo
         valraRoAbout.ShowDialog()
     End Sub
@@ -200,12 +200,12 @@ Partial Public Class Connect
     End Function
 
 
-    Private Sub gettingStartedCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub gettingStartedCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles gettingStartedCommandBarButton.Click
         Dim thistutorial As New Tutorials
         thistutorial.GettingStarted()
     End Sub
 
-    Private Sub BassTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub BassTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles BassTutorialCommandBarButton.Click
         ' The tutorial is marked before it is shown, so it counts as seen even if showing it
         ' fails.
         frmTutorial.MarkTutorial("bass")
@@ -232,7 +232,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub CLVTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub CLVTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles CLVTutorialCommandBarButton.Click
         frmTutorial.MarkTutorial("clv")
         Dim thread As Thread = Thread.CurrentThread
         Dim startingCulture As CultureInfo = thread.CurrentCulture
@@ -253,13 +253,13 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub conjTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub conjTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles conjTutorialCommandBarButton.Click
         frmTutorial.MarkTutorial("conj")
         Dim thistutorial As New Tutorials
         thistutorial.ShowConjoint()
     End Sub
 
-    Private Sub GETutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub GETutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles GETutorialCommandBarButton.Click
         frmTutorial.MarkTutorial("ge")
         Dim thread As Thread = Thread.CurrentThread
         Dim startingCulture As CultureInfo = thread.CurrentCulture
@@ -280,7 +280,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub posTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub posTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles posTutorialCommandBarButton.Click
         frmTutorial.MarkTutorial("pos")
         Dim thread As Thread = Thread.CurrentThread
         Dim startingCulture As CultureInfo = thread.CurrentCulture
@@ -300,7 +300,7 @@ Partial Public Class Connect
             thread.CurrentCulture = startingCulture
         End Try
     End Sub
-    Private Sub priceTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub priceTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles priceTutorialCommandBarButton.Click
         frmTutorial.MarkTutorial("price")
         Dim thread As Thread = Thread.CurrentThread
         Dim startingCulture As CultureInfo = thread.CurrentCulture
@@ -321,7 +321,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub RATutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub RATutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles RATutorialCommandBarButton.Click
         frmTutorial.MarkTutorial("ra")
         Dim thread As Thread = Thread.CurrentThread
         Dim startingCulture As CultureInfo = thread.CurrentCulture
@@ -342,7 +342,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub clustTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub clustTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles clustTutorialCommandBarButton.Click
         frmTutorial.MarkTutorial("clust")
         Dim thread As Thread = Thread.CurrentThread
         Dim startingCulture As CultureInfo = thread.CurrentCulture
@@ -363,7 +363,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub BASSTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub BASSTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles BASSTmplCommandBarButton.Click
         Trace.WriteLine("    Handling BASS Template")
         Trace.Flush()
         ' If the user chose the tutorial from the reminder, no template is built.
@@ -395,7 +395,7 @@ Partial Public Class Connect
 
     End Sub
 
-    Private Sub BASSRunEstimatedAnalogyCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub BASSRunEstimatedAnalogyCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles BASSRunEstimatedAnalogyCommandBarButton.Click
         Trace.WriteLine("    Handling BASS Estimate Parameters Using Analogy")
         Trace.Flush()
         ' If the user chose the tutorial from the reminder, no analogy run is made.

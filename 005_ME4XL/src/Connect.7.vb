@@ -8,7 +8,7 @@ Imports Microsoft.Office.Interop
 
 Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
 
-    Private Sub BASSRunEstimatedPastDataCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub BASSRunEstimatedPastDataCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles BASSRunEstimatedPastDataCommandBarButton.Click
         Trace.WriteLine("    Handling BASS Estimate Parameters from Past Data")
         Trace.Flush()
         ' The tutorial check runs before the culture switch and outside the Try. When it
@@ -46,7 +46,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub BASSRunAnalysisCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub BASSRunAnalysisCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles BASSRunAnalysisCommandBarButton.Click
         Trace.WriteLine("    Handling BASS Run Analysis")
         Trace.Flush()
         If Me.TryTutorial("bass") Then
@@ -71,7 +71,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub CLVRunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub CLVRunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles CLVRunCommandBarButton.Click
         Trace.WriteLine("    Handling CLV Analysis")
         Trace.Flush()
         If Me.TryTutorial("clv") Then
@@ -96,7 +96,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub CLVTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub CLVTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles CLVTmplCommandBarButton.Click
         Trace.WriteLine("    Handling CLV Template")
         Trace.Flush()
         If Me.TryTutorial("clv") Then
@@ -119,7 +119,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub conjStudyDesignTmplButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub conjStudyDesignTmplButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles conjStudyDesignTmplButton.Click
         Trace.WriteLine("Conjoint Study Design Template")
         Trace.Flush()
         If Me.TryTutorial("conj") Then
@@ -167,7 +167,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub conjDataCollectTmplButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub conjDataCollectTmplButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles conjDataCollectTmplButton.Click
         If Me.TryTutorial("conj") Then
             Exit Sub
         End If
@@ -193,7 +193,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub conjEstPrefPartWorthsButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub conjEstPrefPartWorthsButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles conjEstPrefPartWorthsButton.Click
         Trace.WriteLine("MEXL: conjoint EPPWB_C00100")
         Trace.Flush()
         If Me.TryTutorial("conj") Then
@@ -221,7 +221,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub conjGenAnalysisTmplButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub conjGenAnalysisTmplButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles conjGenAnalysisTmplButton.Click
         If Me.TryTutorial("conj") Then
             Exit Sub
         End If
@@ -248,7 +248,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub conjRunAnalysisButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub conjRunAnalysisButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles conjRunAnalysisButton.Click
         Trace.WriteLine("CORA00100")
         Trace.Flush()
         If Me.TryTutorial("conj") Then
@@ -295,7 +295,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         Trace.Flush()
     End Sub
 
-    Private Sub GERunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub GERunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles GERunCommandBarButton.Click
         Trace.WriteLine("    Handling GE/McKinsey Matrix Analysis")
         Trace.Flush()
         If Me.TryTutorial("ge") Then
@@ -320,7 +320,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub GETmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub GETmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles GETmplCommandBarButton.Click
         Trace.WriteLine("    Handling GE/McKinsey Matrix Template")
         Trace.Flush()
         If Me.TryTutorial("ge") Then
@@ -342,7 +342,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub MNLRunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub MNLRunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles MNLRunCommandBarButton.Click
         Trace.WriteLine("    Handling Multinomial Logit Analysis")
         Trace.Flush()
         If Me.TryTutorial("mnl") Then
@@ -369,7 +369,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub MNLTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub MNLTutorialCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles MNLTutorialCommandBarButton.Click
         ' The mnl tutorial is marked before the form is created, so the mark is set even if
         ' showing the tutorial throws.
         frmTutorial.MarkTutorial("mnl")
@@ -393,7 +393,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub MNLTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub MNLTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles MNLTmplCommandBarButton.Click
         Trace.WriteLine("    Handling Multinomial Logit Template")
         Trace.Flush()
         If Me.TryTutorial("mnl") Then
@@ -415,7 +415,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub posRunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub posRunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles posRunCommandBarButton.Click
         If Me.TryTutorial("pos") Then
             Exit Sub
         End If
@@ -449,7 +449,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub posTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub posTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles posTmplCommandBarButton.Click
         Trace.WriteLine("    Handling Positioning Template")
         Trace.Flush()
         If Me.TryTutorial("pos") Then
@@ -471,7 +471,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
         End Try
     End Sub
 
-    Private Sub priceRunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub priceRunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles priceRunCommandBarButton.Click
         Trace.WriteLine("    Handling Pricing Run Analysis")
         Trace.Flush()
         If Me.TryTutorial("price") Then

@@ -8,7 +8,7 @@ Imports System.Globalization
 Partial Public Class Connect
     Implements IDTExtensibility2
 
-    Private Sub priceTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub priceTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles priceTmplCommandBarButton.Click
         Trace.WriteLine("    Handling Pricing Template")
         Trace.Flush()
         ' When this returns True, the handler returns before any culture change or template
@@ -40,7 +40,7 @@ Partial Public Class Connect
     End Sub
 
     'end the PRICING analysis handler
-    Private Sub RARunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub RARunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles RARunCommandBarButton.Click
         If TryTutorial("ra") Then Exit Sub
         Dim thrd As Thread = Thread.CurrentThread
         Dim saveCulture As CultureInfo = thrd.CurrentCulture
@@ -64,7 +64,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub RATmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub RATmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles RATmplCommandBarButton.Click
         If TryTutorial("ra") Then Exit Sub
         Dim thrd As Thread = Thread.CurrentThread
         Dim saveCulture As CultureInfo = thrd.CurrentCulture
@@ -85,7 +85,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub RACalibrateCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub RACalibrateCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles RACalibrateCommandBarButton.Click
         If TryTutorial("ra") Then Exit Sub
         Dim thrd As Thread = Thread.CurrentThread
         Dim saveCulture As CultureInfo = thrd.CurrentCulture
@@ -107,7 +107,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub clustTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub clustTmplCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles clustTmplCommandBarButton.Click
         Trace.WriteLine("    Handling Cluster Template")
         Trace.Flush()
         If TryTutorial("clust") Then Exit Sub
@@ -130,7 +130,7 @@ Partial Public Class Connect
     ''' <summary>
     ''' This handler has no tutorial check and goes straight to the edit-mode check.
     ''' </summary>
-    Private Sub clustLatentCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub clustLatentCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles clustLatentCommandBarButton.Click
         Dim thrd As Thread = Thread.CurrentThread
         Dim saveCulture As CultureInfo = thrd.CurrentCulture
         Try
@@ -223,10 +223,10 @@ Partial Public Class Connect
                         LC.CreateSegmentAverages(wks, iLoc, I)
                         iLoc = iLoc + 2
 
-                        ' And evaluates CanRunDisc(I) even when bDiscrim is False. The same
+                        ' AndAlso asks CanRunDisc(I) only when bDiscrim is True. The same
                         ' condition gates the tables below, so discriminant tables only appear
                         ' for reports where RunDiscriminant ran.
-                        If LC.bDiscrim And LC.CanRunDisc(I) Then
+                        If LC.bDiscrim AndAlso LC.CanRunDisc(I) Then
                             Trace.WriteLine("        ... Running DA")
                             Trace.Flush()
 
@@ -246,7 +246,7 @@ Partial Public Class Connect
 
                         LC.CreateSegmentMembership(wks, iLoc, I)
                         iLoc = iLoc + 2
-                        If LC.bDiscrim And LC.CanRunDisc(I) Then
+                        If LC.bDiscrim AndAlso LC.CanRunDisc(I) Then
                             LC.CreateDiscSig(wks, iLoc, I)
                             LC.CreateDiscConfusion(wks, iLoc, I)
                             LC.CreateDiscFunc(wks, iLoc, I)
@@ -277,7 +277,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Private Sub clustRunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub clustRunCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles clustRunCommandBarButton.Click
         If TryTutorial("clust") Then Exit Sub
 
         Dim thrd As Thread = Thread.CurrentThread
@@ -303,7 +303,7 @@ Partial Public Class Connect
         applicationObject.Calculation = XlCalculation.xlCalculationAutomatic
 
     End Sub
-    Private Sub clustClassifyCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub clustClassifyCommandBarButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles clustClassifyCommandBarButton.Click
         If TryTutorial("clust") Then Exit Sub
 
         Dim thrd As Thread = Thread.CurrentThread
@@ -329,7 +329,7 @@ Partial Public Class Connect
 
     End Sub
 
-    Private Sub mexlAboutButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub mexlAboutButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles mexlAboutButton.Click
         Dim frm As frmAboutMEXL = New frmAboutMEXL(lfileLicense)
         frm.ShowDialog()
         ' The licence is reread after the dialog closes, whatever result it returned, so
@@ -337,7 +337,7 @@ Partial Public Class Connect
         lfileLicense.ReloadLicense()
     End Sub
 
-    Private Sub mexlBuyPurchaseButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub mexlBuyPurchaseButton_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles mexlBuyPurchaseButton.Click
         Dim frm As frmAboutMEXL = New frmAboutMEXL(lfileLicense)
         frm.ShowDialog()
         lfileLicense.ReloadLicense()

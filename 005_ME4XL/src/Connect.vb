@@ -149,22 +149,6 @@ Partial Public Class Connect
     End Function
 
     ''' <summary>
-    ''' The ByRef Integer counts are passed as pointers, so the native routine can read them and may
-    ''' also change them.
-    ''' </summary>
-    <DllImport("mnlwrapper.dll", EntryPoint:="mdprem", CallingConvention:=CallingConvention.Cdecl)> _
-    Private Shared Function MDPREM(ByRef ret As Integer, ByVal tempstr As String, ByVal prefile As String, ByVal outfn As String, ByVal scratchfile1 As String, ByVal scratchfile2 As String, ByVal diafn As String, ByRef ns As Integer, ByRef np As Integer, ByRef nf As Integer, ByRef len As Integer, ByRef ipref As Integer, ByRef nrw As Integer, ByRef ityp As Integer, ByRef ifLogic As Integer, ByRef pSvdOut As Double, ByVal logFile As String, ByVal clsID As String) As Integer
-    End Function
-
-    Private Declare Function GetSystemMetrics Lib "user32" (ByVal nIndex As Int32) As Int32
-    ''' <summary>
-    ''' Every device context obtained from GetDC must be handed back with ReleaseDC.
-    ''' </summary>
-    Private Declare Function GetDC Lib "user32" (ByVal hwnd As Int32) As Int32
-    Private Declare Function GetDeviceCaps Lib "gdi32" (ByVal hDC As Int32, ByVal nIndex As Int32) As Int32
-    Private Declare Function ReleaseDC Lib "user32" (ByVal hwnd As Int32, ByVal hDC As Int32) As Int32
-
-    ''' <summary>
     ''' Every delete is wrapped in Try so that a missing or already-removed control cannot stop
     ''' Excel from closing.
     ''' </summary>

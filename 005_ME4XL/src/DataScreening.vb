@@ -319,16 +319,16 @@ Private _BadCorrelation(,) As Integer
                             Select Case .DataScreenDeleteOption
                                 ' Abort here means delete this column and every later low-variance
                                 ' one; it does not stop screening.
-                                Case MEXLgui.enDataScrnOptions.OutputResultAndAbort
+                                Case enDataScrnOptions.OutputResultAndAbort
                                     bColsDeleted(bColsDeleted.Length - 1) = False
-                                Case MEXLgui.enDataScrnOptions.DeleteAndTryAgain
+                                Case enDataScrnOptions.DeleteAndTryAgain
                                     bColsDeleted(bColsDeleted.Length - 1) = True
                                     bAdd = True
-                                Case MEXLgui.enDataScrnOptions.Abort
+                                Case enDataScrnOptions.Abort
                                     bColsDeleted(bColsDeleted.Length - 1) = True
                                     bAdd = True
                                     bAllDeleted = True
-                                Case MEXLgui.enDataScrnOptions.Continue
+                                Case enDataScrnOptions.Continue
                                     bColsDeleted(bColsDeleted.Length - 1) = False
                                     bContinueAllDeleted = True
                             End Select
@@ -363,7 +363,7 @@ Private _BadCorrelation(,) As Integer
                 .ShowDialog()
                 bSkipDeleteStep = False
                 Select Case .DataScreenOption
-                Case MEXLgui.enDataScrnOptions.DeleteAndTryAgain
+                Case enDataScrnOptions.DeleteAndTryAgain
                         ' Entry 0 keeps the leading title ahead of the kept columns' titles.
                         ReDim newTitles(0)
                         newTitles(0) = Me.ColumnTitles(0)
@@ -403,15 +403,15 @@ Private _BadCorrelation(,) As Integer
 
                         _AbortProcessing = False
 
-                    Case MEXLgui.enDataScrnOptions.OutputResultAndAbort
+                    Case enDataScrnOptions.OutputResultAndAbort
                         OutData = _CurrData
                         _AbortProcessing = True
 
-                    Case MEXLgui.enDataScrnOptions.Abort
+                    Case enDataScrnOptions.Abort
                         DataScreeningResult = enDataScreenOutput.Complicated
                         _AbortProcessing = True
 
-                    Case MEXLgui.enDataScrnOptions.Continue
+                    Case enDataScrnOptions.Continue
                         _AbortProcessing = False
 
                 End Select
@@ -455,7 +455,7 @@ Private _BadCorrelation(,) As Integer
                 fDataScreenOpts.ShowDialog()
                 question = "Got questions answered, option " & fDataScreenOpts.DataScreenOption
                 Select Case fDataScreenOpts.DataScreenOption
-                    Case MEXLgui.enDataScrnOptions.DeleteAndTryAgain
+                    Case enDataScrnOptions.DeleteAndTryAgain
 
                         ' start of VBDataScrnMem codeblock
                         WriteLine("DSCORRT: SELECT=>DaTA")
@@ -603,20 +603,20 @@ Private _BadCorrelation(,) As Integer
                         DataScreeningResult = enDataScreenOutput.DataFixed
                         _AbortProcessing = False
 
-                    Case MEXLgui.enDataScrnOptions.OutputResultAndAbort
+                    Case enDataScrnOptions.OutputResultAndAbort
                         WriteLine("DSCORRT: SELECT=>ORaA")
                         Flush()
                         ' OutData gets the data as it stood before any correlation deletion.
                         OutData = _CurrData
                         _AbortProcessing = True
 
-                    Case MEXLgui.enDataScrnOptions.Abort
+                    Case enDataScrnOptions.Abort
                         WriteLine("DSCORRT: SELECT=>A")
                         Flush()
                         DataScreeningResult = enDataScreenOutput.Complicated
                         _AbortProcessing = True
 
-                    Case MEXLgui.enDataScrnOptions.Continue
+                    Case enDataScrnOptions.Continue
                         WriteLine("DSCORRT: SELECT=>C")
                         Flush()
                         _AbortProcessing = False

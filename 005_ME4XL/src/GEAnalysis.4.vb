@@ -21,7 +21,7 @@ Partial Public Class GEAnalysis
         Dim info As InstallInfo = New InstallInfo
 
         '04-08-2011: GE Colors
-        Dim imgPath As String = MEXLgui.InstallInfo.GetPath(False) & "GEbackground.bmp"
+        Dim imgPath As String = InstallInfo.GetPath(False) & "GEbackground.bmp"
 
         Return imgPath
     End Function

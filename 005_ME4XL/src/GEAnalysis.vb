@@ -22,41 +22,10 @@ Partial Public Class GEAnalysis
     Private wks_Hidden As Object
     Private range As Object
     Private iItems As Integer
+    Private Const vbBlack As Integer = 0 ' the VB6 colour constant, which .NET does not have
     Private iHorFactors As Integer
     Private iVerFactors As Integer
     Private iWeights As Integer
-
-    ''' <summary>
-    ''' Being a Structure, assigning one CellRanges to another copies the fields, but each field
-    ''' holds a reference, so both copies point at the same range objects.
-    ''' </summary>
-    Structure CellRanges
-        Public wS_Brands As Object
-
-        Public wS_Attributes As Object
-
-        Public wS_vWeights As Object
-        Public wS_vRatings As Object
-        Public wS_vRatings_Title As Object
-        Public wS_vRatings_Extension As Object '* Ratings extension due to additional inputted values
-
-        Public wS_hWeights As Object
-        Public wS_hRatingsHeader As Object
-        Public wS_HRatings As Object
-        Public wS_hRatingsTitle As Object
-        Public wS_hRatingsExtension As Object '* Ratings extension due to additional inputted values
-
-        Public wS_ConfirmAttribute As Object
-
-        Public wS_Values As Object
-        Public wS_Weight As Object
-        Public wS_DataOutput As Object
-
-        Public headerWeights As Object
-
-        Public wS_MarketSizes As Object
-
-    End Structure
 
     ''' <summary>
     ''' Held in fields, so single members can be assigned in place without copying the structure

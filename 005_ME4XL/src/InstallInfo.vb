@@ -102,6 +102,8 @@ Public Class InstallInfo
 
         If p.StartsWith(prefix) Then
             local = p.Remove(0, prefix.Length)
+            ' On a system whose paths start at "/", that "/" is the URI's third slash: put it back.
+            If System.IO.Path.DirectorySeparatorChar = "/"c Then local = "/" & local
         Else
             local = p
         End If

@@ -55,7 +55,7 @@ Partial Public Class MNLAnalysis
 
             If Not Utils.ValidWB(wbOrig) Then Exit Sub
 
-            Dim myFrmMNLAnalysis As MEXLgui.frmMNLAnalysis = New MEXLgui.frmMNLAnalysis()
+            Dim myFrmMNLAnalysis As frmMNLAnalysis = New frmMNLAnalysis()
 
             Dim bWkBkReadOnly As Boolean = wbOrig.ReadOnly
             myFrmMNLAnalysis.DisableSavingChoice = bWkBkReadOnly

@@ -34,6 +34,13 @@ Public Class MissingValues
         ColumnsLabelsNotAvailable
         BothLabelsNotAvailable
         LabelsAvailable
+        ' Names the callers use for the same layouts: labels in the first row and column, or in
+        ' the first row only. The Bass ranges hold data only; their labels stand in the template's
+        ' rows beside the range.
+        ColRow = LabelsAvailable
+        RowAndColumnLabels = LabelsAvailable
+        ColOnly = RowsLabelsNotAvailable
+        LabelsInRows = BothLabelsNotAvailable
     End Enum
 
     Private _MissingRowList As New SortedList
@@ -52,6 +59,9 @@ Public Class MissingValues
         None
         Positioning
         Cluster
+        CrossSection
+        ClusterSegmentation
+        Mean
     End Enum
 
     Public DeletedRows() As Integer

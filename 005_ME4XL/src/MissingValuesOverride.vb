@@ -28,13 +28,13 @@ Public Class MissingValuesOverride
         ColOffsetTitles = 0
         ColIdxInTable = 1
         RowIdxInTable = 1
-        If mvmodel = enModel.PositioningPreference Then
+        If mvmodel = DataScreening.enModel.PositioningPreference Then
             'either a) no column labels, no segm
             '       b) column labels available, no segm
             '       c) no column labels, segm available
             '       d) no column labels, no segm
             If (Not auxDataMV Is Nothing) AndAlso _
-                auxDataMV.mvmodel = enModel.PositioningPerceptual Then
+                auxDataMV.mvmodel = DataScreening.enModel.PositioningPerceptual Then
                 ' Preference data lines up with the perceptual data when the column counts match,
                 ' and one extra column is taken as a leading segment column.
                 If rngData.Columns.Count = auxDataMV.rngData.Columns.Count Then
@@ -43,7 +43,7 @@ Public Class MissingValuesOverride
                 ElseIf rngData.Columns.Count = auxDataMV.rngData.Columns.Count + 1 Then
                     ' The model is switched here, so later reads of mvmodel see the segmented
                     ' variant.
-                    mvmodel = enModel.PositioningPreferenceSeg
+                    mvmodel = DataScreening.enModel.PositioningPreferenceSeg
                     InputColsOffset = 1
                 Else
                     InputColsOffset = 0
@@ -52,9 +52,9 @@ Public Class MissingValuesOverride
             Else
                 InputColsOffset = 0 ' Default value is zero.
             End If
-        ElseIf mvmodel = enModel.PositioningPreferenceSeg Then
+        ElseIf mvmodel = DataScreening.enModel.PositioningPreferenceSeg Then
             If (Not auxDataMV Is Nothing) AndAlso _
-            auxDataMV.mvmodel = enModel.PositioningPerceptual Then
+            auxDataMV.mvmodel = DataScreening.enModel.PositioningPerceptual Then
                 If (rngData.Columns.Count = auxDataMV.rngData.Columns.Count) Then
                     ' A segmented model whose columns match the perceptual data exactly leaves no
                     ' room for the segment column.

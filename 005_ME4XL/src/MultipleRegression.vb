@@ -6,7 +6,7 @@ Imports System
 ''' equation predicts the gaps.
 ''' </summary>
 Public Class MultipleRegression
-    Public RegData As Matrix
+    Public RegData As DotNetMatrix.Matrix
     ''' <summary>
     ''' True where a cell holds an observed value, and set to True once a cell is filled. Must match
     ''' ResultData in size.
@@ -52,7 +52,7 @@ Public Class MultipleRegression
                     ByVal RowMissingList As SortedList, _
                     ByVal RowTitles() As String, _
                     ByVal ColTitles() As String)
-        RegData = New Matrix(ActualData)
+        RegData = New DotNetMatrix.Matrix(ActualData)
         ResultData = ActualData
         ActDataInBool = ActualDataInBoolean
         MissingRowList = RowMissingList
@@ -272,19 +272,19 @@ Public Class MultipleRegression
     ''' intercept column, or there are fewer complete rows than columns in X.
     ''' </summary>
     Private Function GetCoefficients(ByVal dX(,) As Double, ByVal dY(,) As Double) As Double(,)
-        Dim MatrixX, MatrixXTranspose, MatrixXTransMultiplyMatrixX As Matrix
-        Dim MatrixXTransMultiplyMatrixXInvert, MatrixXTranspMultiplyMatrixY, MatrixOfCoefficients As Matrix
-        Dim MatrixY As Matrix
-        Dim matTest As GeneralMatrix
+        Dim MatrixX, MatrixXTranspose, MatrixXTransMultiplyMatrixX As DotNetMatrix.Matrix
+        Dim MatrixXTransMultiplyMatrixXInvert, MatrixXTranspMultiplyMatrixY, MatrixOfCoefficients As DotNetMatrix.Matrix
+        Dim MatrixY As DotNetMatrix.Matrix
+        Dim matTest As DotNetMatrix.GeneralMatrix
 
-        MatrixX = New Matrix(dX)
-        MatrixY = New Matrix(dY)
+        MatrixX = New DotNetMatrix.Matrix(dX)
+        MatrixY = New DotNetMatrix.Matrix(dY)
 
         MatrixXTranspose = MatrixX.Transpose
         MatrixXTransMultiplyMatrixX = MatrixXTranspose.Multiply(MatrixX)
         'Check for singularity
 
-        matTest = New GeneralMatrix(MatrixXTransMultiplyMatrixX.ColumnPackedCopy, MatrixXTransMultiplyMatrixX.RowDimension)
+        matTest = New DotNetMatrix.GeneralMatrix(MatrixXTransMultiplyMatrixX.ColumnPackedCopy, MatrixXTransMultiplyMatrixX.RowDimension)
 
         ' X'X is symmetric, so its column-packed copy gives the same matrix whichever packing
         ' GeneralMatrix expects.
@@ -309,7 +309,7 @@ Public Class MultipleRegression
         Dim YBar, SumOfSquareError, VarianceOfY As Double
         Dim SumOfY, YByN, Residual, Estimator, RSquare As Double
         Dim YIterate, DataCount As Integer
-        Dim MyCoefficients, MyX, MyMultiplication As Matrix
+        Dim MyCoefficients, MyX, MyMultiplication As DotNetMatrix.Matrix
 
         'Calculate mean of Y
         For YIterate = 0 To dY.GetUpperBound(0)
@@ -331,8 +331,8 @@ Public Class MultipleRegression
         'Calculate Residual
 
         'Each element of the matrix of dX * Coefficient matrix needs to be subtracted from each corresponding Yvalue
-        MyX = New Matrix(dX)
-        MyCoefficients = New Matrix(dCoeffs)
+        MyX = New DotNetMatrix.Matrix(dX)
+        MyCoefficients = New DotNetMatrix.Matrix(dCoeffs)
         MyMultiplication = MyX.Multiply(MyCoefficients)
         'Matrix set to nothing
         MyX = Nothing

@@ -619,3 +619,21 @@ ExitHere:
     End Sub
 
 End Class
+
+''' <summary>
+''' How Optimizer treats its target cell: Maximize, Minimize, or reach TargetValue.
+''' </summary>
+Public Enum TargetCellType
+    Maximize
+    Minimize
+    Target
+End Enum
+
+''' <summary>
+''' How a constraint cell relates to its BoundaryValue.
+''' </summary>
+Public Enum ConstraintType
+    Smaller
+    Equal
+    Greater
+End Enum

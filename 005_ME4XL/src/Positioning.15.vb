@@ -19,11 +19,61 @@ Partial Public Class Positioning
         Dim tok As String = ""
         Dim stressTitle As String = ""
 
+        Dim tokens() As String
+        Dim i As Integer
+
         errString = ""
         warnString = ""
         nTokens = 0
 
         nRecordsMax = 0
+
+        ' Shares are read 1-based (1 to ns), recovery 1-based (1 to nrw) and the seven diagnostics
+        ' 0-based, as AddIdealPointDiagnostics reads them. Each line of the file is a keyword and
+        ' its values.
+        obsShares = Array.CreateInstance(GetType(Double), ns + 1)
+        modelShares = Array.CreateInstance(GetType(Double), ns + 1)
+        prefRecovery = Array.CreateInstance(GetType(Double), nrw + 1)
+        diagnostics = Array.CreateInstance(GetType(Double), 7)
+        Using reader As New IO.StreamReader(filename)
+            Do While reader.Peek() >= 0
+                line = reader.ReadLine()
+                tokens = line.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                nTokens = tokens.Length
+                If nTokens = 0 Then Continue Do
+                nRecordsMax += 1
+                tok = tokens(0)
+                For i = 1 To nTokens - 1
+                    Select Case tok
+                        Case "Diagnostics"
+                            If i <= 7 Then diagnostics(i - 1) = Double.Parse(tokens(i), Globalization.CultureInfo.InvariantCulture)
+                        Case "ObservedShares"
+                            If i <= ns Then obsShares(i) = Double.Parse(tokens(i), Globalization.CultureInfo.InvariantCulture)
+                        Case "ModelShares"
+                            If i <= ns Then modelShares(i) = Double.Parse(tokens(i), Globalization.CultureInfo.InvariantCulture)
+                        Case "Recovery"
+                            If i <= nrw Then prefRecovery(i) = Double.Parse(tokens(i), Globalization.CultureInfo.InvariantCulture)
+                    End Select
+                Next
+                Select Case tok
+                    Case "Stress"
+                        stressTitle = line
+                    Case "Warning"
+                        warnString &= line.Substring(tok.Length).Trim() & vbCrLf
+                    Case "Error"
+                        errString &= line.Substring(tok.Length).Trim() & vbCrLf
+                End Select
+            Loop
+        End Using
+        Trace.WriteLine("    FixFold output: " & nRecordsMax & " records, " & stressTitle)
+        Trace.Flush()
+        If warnString <> "" Then
+            Trace.WriteLine("    FixFold warning: " & warnString)
+            Trace.Flush()
+        End If
+        If errString <> "" Then
+            Throw New Exception("The ideal point model could not be computed: " & errString)
+        End If
 
     End Sub
 

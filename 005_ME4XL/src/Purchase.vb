@@ -8,6 +8,7 @@ Public Class Purchase
     Private Shared ReadOnly iv() As Byte = New Byte(7) {} 'IV_PLACEHOLDER
 
     Private Const ME4ExcelHardCoded As Integer = 262816
+    Private Declare Function ShellExecute Lib "shell32.dll" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
 
     Public Shared Function ActivateSilentNet(ByRef LFile1 As SKCLNET.LFile) As Boolean
         Trace.WriteLine("P_____:  F1")

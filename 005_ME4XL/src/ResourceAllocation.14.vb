@@ -23,17 +23,17 @@ Partial Public Class ResourceAllocation
     Private Sub EvaluateConstraints(ByRef opt As Optimizer, ByRef globalRng As Object, ByRef iCons As Integer, _
             ByRef frmCons As frmRAConstraints, ByVal i As Integer, ByVal rowOffset As Integer, ByVal colOffset As Integer)
 
-        If frmCons.cbMinimum(i) Or frmCons.IsMax(i) Then
+        If frmCons.IsMin(i) Or frmCons.IsMax(i) Then
             'create a box constraint for minimum
             opt.Constraints(iCons) = New Optimizer.TConstraint
             opt.Constraints(iCons).wks = globalRng.Worksheet
             opt.Constraints(iCons).Row = GetRow(globalRng) + rowOffset
             opt.Constraints(iCons).Col = GetCol(globalRng) + colOffset
-            If frmCons.cbMinimum(i) Then
+            If frmCons.IsMin(i) Then
                 opt.Constraints(iCons).BoundaryValue = frmCons.GetMin(i)
                 ' Equal minimum and maximum become a single Equal constraint rather than a >=
                 ' and <= pair.
-                If frmCons.cbMinimum(i) And frmCons.IsMax(i) And frmCons.GetMin(i) = frmCons.GetMax(i) Then
+                If frmCons.IsMin(i) And frmCons.IsMax(i) And frmCons.GetMin(i) = frmCons.GetMax(i) Then
                     opt.Constraints(iCons).Type = ConstraintType.Equal
                 Else
                     opt.Constraints(iCons).Type = ConstraintType.Greater
@@ -46,7 +46,7 @@ Partial Public Class ResourceAllocation
 
             ' The maximum gets its own <= entry only when both limits are set and differ; with
             ' only a maximum, the first entry already holds it.
-            If frmCons.cbMinimum(i) And frmCons.IsMax(i) And Not (frmCons.GetMin(i) = frmCons.GetMax(i)) Then
+            If frmCons.IsMin(i) And frmCons.IsMax(i) And Not (frmCons.GetMin(i) = frmCons.GetMax(i)) Then
                 'create a box constraint for maximum with <=
                 opt.Constraints(iCons) = New Optimizer.TConstraint
                 opt.Constraints(iCons).wks = globalRng.Worksheet

@@ -19,18 +19,7 @@ Partial Public Class ResourceAllocation
 
     'Excel stuff
     Private _wksRACali As Object
-    Private Enum enReAllocation
-        None
-        Simple
-        Interactive
-    End Enum
     Private _CurrentJob As enReAllocation = enReAllocation.None
-    'Calibration Enums
-    Private Enum enCalibration
-        Relative = 0
-        Absolute
-        Percent '100% = 100 points on response function
-    End Enum
     Private _Effort As enCalibration = enCalibration.Relative
     Private _Outcome As enCalibration = enCalibration.Relative
     'The unnamed cell

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 Public Class SWKfrmActivateOnline
-    Private m_MainLicensing As Licensing
+    Private m_MainLicensing As Object 'Licensing here, or 006's own Licensing; its members are called late-bound
     Private m_license As SWKClientLicense
     Private m_bNetwork As Boolean
     Public ReadOnly Property NetworkLicense() As Boolean
@@ -9,7 +9,7 @@ Public Class SWKfrmActivateOnline
             Return m_bNetwork
         End Get
     End Property
-    Public Sub New(ByVal myLicensing As Licensing, ByVal license As SWKClientLicense)
+    Public Sub New(ByVal myLicensing As Object, ByVal license As SWKClientLicense)
         m_MainLicensing = myLicensing
         m_license = license
 
@@ -133,9 +133,9 @@ Public Class SWKfrmActivateOnline
             Trace.Flush()
             Me.Close()
         Else
-            ' On failure only a trace is written; no message is shown and the dialog stays open.
             Trace.WriteLine("SWKFAO-BAC00300: " & m_license.LastError.ToString())
             Trace.Flush()
+            MessageBox.Show("The license was not activated.  Error: (" & m_license.LastError.ErrorNumber & ")" & m_license.LastError.ErrorString, "Activation", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End If
     End Sub
 

@@ -1,4 +1,4 @@
-Imports MEXL.InstallInfo
+Imports ME4XL.InstallInfo
 Public Class frmGEInteractiveTemplate
 
     Dim CurrentDlg As TemplateDialogs = TemplateDialogs.Items
@@ -95,7 +95,7 @@ Public Class frmGEInteractiveTemplate
 
         ' The designer hides all four steps; this shows the first one.
         SelItems.Visible = True
-        Dim InstallInfo As New MEXL.InstallInfo
+        Dim InstallInfo As New ME4XL.InstallInfo
         HelpProvider4Me.HelpNamespace = GetPath(False) & "MExl.chm"
         UpdateHelpfile()
     End Sub

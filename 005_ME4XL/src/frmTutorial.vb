@@ -123,7 +123,7 @@ Public Class frmTutorial
             Case "mnl"
                 tut.ShowMNL()
 
-            Case "clv"
+            Case "pos"
                 tut.ShowPositioning()
 
             Case "ra"
