@@ -269,7 +269,9 @@ Public Class frmAnalysisOpts
   End Sub
   Private Sub rbOptimizeMarketShares_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbOptimizeMarketShares.CheckedChanged
     If rbOptimizeMarketShares.Checked Then
-      tbOptimize.Value = 100
+      ' Maximum (100) rather than the number: the designer checks this button before it sets the
+      ' track bar's range, and Mono's TrackBar rejects 100 there.
+      tbOptimize.Value = tbOptimize.Maximum
     End If
   End Sub
 End Class

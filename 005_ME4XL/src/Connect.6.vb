@@ -93,7 +93,7 @@ Partial Public Class Connect
         Dim code As InstallInfo = New InstallInfo()
         ' helpFile is set only here. The right-menu help handler reuses the path stored by this
         ' handler.
-        helpFile = InstallInfo.GetPath(False) + "\MExl.chm"
+        helpFile = InstallInfo.GetPath(False) + "MExl.chm"
         Dim navigator As HelpNavigator = HelpNavigator.TableOfContents
         ' Help.ShowHelp needs a parent control, and a fresh, unattached one is enough.
         Dim parent As Control = New System.Windows.Forms.Control()

@@ -523,9 +523,10 @@ ExitHere:
             ' XMag=7, Yc=8 and Jb=1 give C=2 and B=-5, so the vertex is at 5/4 = 1.25.
             C = (Ya - 2 * XMag + Yc) / (2 * Jb ^ 2)
             B = (4 * XMag - 3 * Ya - Yc) / (2 * Jb)
-            ' When C is zero or less, the fit has no minimum, so the best bracketed jump is used
-            ' instead.
-            If C > 0 Then
+            ' When C is zero or less, the fit has no minimum, and when B is not negative its
+            ' minimum lies at no forward jump (a zero jump would stall every later pass), so the
+            ' best bracketed jump is used instead.
+            If C > 0 And B < 0 Then
                 jump = -B / (2 * C)
             Else
                 jump = Jb

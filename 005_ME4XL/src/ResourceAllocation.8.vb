@@ -243,7 +243,7 @@ Partial Public Class ResourceAllocation
             For j = 1 To calrange.Rows.Count - 1
                 'read calibration data, which may or may not be relative
                 Dim effort As Object = calrange.Cells(j + 1, 2 * i - 1).Value
-                If frmCal.cbFunction.Checked And Not _relativeEffort Then
+                If Not _relativeEffort Then
                     'convert abs to relative
                     CalData(j, 1) = TextToDouble(effort, maxEff) / TextToDouble(calrange.Cells(calrange.Rows.Count / 2 + 1, 2 * i - 1).Value)
                     bHoldingValue = True
@@ -251,7 +251,7 @@ Partial Public Class ResourceAllocation
                     CalData(j, 1) = TextToDouble(effort, maxEff)
                 End If
                 If j = 1 Or TextToDouble(effort) > maxEff Then
-                    maxEff = CalData(j, 1)
+                    maxEff = TextToDouble(effort)
                 End If
                 Dim outcome As Object = calrange.Cells(j + 1, 2 * i).Value
                 If (Not frmCal.cbFunction.Checked And Not _relativeOutcome) _

@@ -47,13 +47,20 @@ Public Class Tutorials
     End Sub
 
     ''' <summary>
-    ''' The shell picks the viewer registered for PDF files.
+    ''' The shell picks the viewer registered for PDF files; without one the user is told which file
+    ''' to open.
     ''' </summary>
     Private Sub ShowTutorial(ByVal fileName As String)
         Dim path As String = InstallInfo.GetPath() & fileName
         Trace.WriteLine("    Opening tutorial " & path)
         Trace.Flush()
-        Process.Start(path)
+        Try
+            Process.Start(path)
+        Catch ex As Exception
+            Trace.WriteLine("    Unable to open the tutorial: " & ex.Message)
+            Trace.Flush()
+            MsgBox("No viewer could open the tutorial " & path, MsgBoxStyle.Exclamation)
+        End Try
     End Sub
 
 End Class

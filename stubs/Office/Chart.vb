@@ -192,8 +192,46 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
         Public Sub SetElement(ByVal Element As Object)
         End Sub
+        ''' <summary>Hit-tests the pixel (x, y): a series point within 3 px gives xlSeries with the series
+        ''' and point index (the nearest; the top-most, last series on a tie), else the plot area, the
+        ''' chart area or nothing. A point goes to pixels as the chart handler's click goes back: axis
+        ''' scale over PlotArea.Inside*, offset by ChartArea.Left/Top, in points, times the window zoom,
+        ''' over the screen's points per pixel (72 / dpi).</summary>
         Public Sub GetChartElement(ByVal x As Integer, ByVal y As Integer, ByRef ElementID As Integer, ByRef Arg1 As Integer, ByRef Arg2 As Integer)
             ElementID = XlChartItem.xlNothing : Arg1 = 0 : Arg2 = 0
+            Dim dpi As Single
+            Using g = System.Drawing.Graphics.FromHwnd(IntPtr.Zero)
+                dpi = g.DpiX
+            End Using
+            Dim scale = CDbl(_wb.Application.ActiveWindow.Zoom) / 100 / (72.0 / dpi)
+            Dim ax = CType(Axes(XlAxisType.xlCategory), Axis), ay = CType(Axes(XlAxisType.xlValue), Axis)
+            Dim x0 = CDbl(ax.MinimumScale), x1 = CDbl(ax.MaximumScale), y0 = CDbl(ay.MinimumScale), y1 = CDbl(ay.MaximumScale)
+            Dim left = CDbl(PlotArea.InsideLeft) + CDbl(ChartArea.Left), top = CDbl(PlotArea.InsideTop) + CDbl(ChartArea.Top)
+            Dim w = CDbl(PlotArea.InsideWidth), h = CDbl(PlotArea.InsideHeight)
+            Dim best = 3.0
+            For si = _series.Count To 1 Step -1
+                Dim ys = TryCast(_series(si - 1).Values, Array), xs = TryCast(_series(si - 1).XValues, Array)
+                If ys Is Nothing Then Continue For
+                For k = 1 To ys.Length
+                    Dim yv = ys.GetValue(ys.GetLowerBound(0) + k - 1)
+                    Dim xv As Object = k
+                    If xs IsNot Nothing AndAlso k <= xs.Length Then xv = xs.GetValue(xs.GetLowerBound(0) + k - 1)
+                    If yv Is Nothing OrElse xv Is Nothing OrElse Not IsNumeric(yv) OrElse Not IsNumeric(xv) Then Continue For
+                    Dim px = (left + (CDbl(xv) - x0) / (x1 - x0) * w) * scale
+                    Dim py = (top + (1 - (CDbl(yv) - y0) / (y1 - y0)) * h) * scale
+                    Dim d = Math.Sqrt((px - x) ^ 2 + (py - y) ^ 2)
+                    If d < best OrElse (d = best AndAlso ElementID <> XlChartItem.xlSeries) Then
+                        ElementID = XlChartItem.xlSeries : Arg1 = si : Arg2 = k : best = d
+                    End If
+                Next
+            Next
+            If ElementID = XlChartItem.xlSeries Then Return
+            Dim ptX = x / scale, ptY = y / scale
+            If ptX >= left AndAlso ptX <= left + w AndAlso ptY >= top AndAlso ptY <= top + h Then
+                ElementID = XlChartItem.xlPlotArea
+            ElseIf ptX >= CDbl(ChartArea.Left) AndAlso ptX <= CDbl(ChartArea.Left) + CDbl(ChartArea.Width) AndAlso ptY >= CDbl(ChartArea.Top) AndAlso ptY <= CDbl(ChartArea.Top) + CDbl(ChartArea.Height) Then
+                ElementID = XlChartItem.xlChartArea
+            End If
         End Sub
 
         Public Sub Activate()

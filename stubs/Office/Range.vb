@@ -150,6 +150,12 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>Writes one value as a user would type it (strings are parsed: formulas, numbers, ').</summary>
         Public Sub WriteCell(ws As Worksheet, r As Integer, c As Integer, v As Object)
             Dim cell = ws.XL.Cell(r, c)
+            If TypeOf v Is String AndAlso (CStr(v) = "" OrElse CStr(v).StartsWith("'")) Then
+                ' As in the host: "" empties the cell; a leading apostrophe is the prefix (ClosedXML drops it).
+                If cell.HasFormula Then cell.FormulaA1 = ""
+                If CStr(v) = "" Then cell.Value = Blank.Value Else cell.Value = CStr(v)
+                Return
+            End If
             If TypeOf v Is String Then
                 Dim isF As Boolean
                 Dim p = ParseTyped(CStr(v), cell.Style.NumberFormat.Format, isF)

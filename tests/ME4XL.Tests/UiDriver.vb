@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 Public Class UiDriver
     Implements IDisposable
 
-    Private ReadOnly _answers As New List(Of Func(Of Form, Boolean))
+    Private ReadOnly _answers As New List(Of Tuple(Of Func(Of Form, Boolean), Action(Of Form)))
     Private ReadOnly _timer As New Timer With {.Interval = 150}
     Private ReadOnly _handled As New HashSet(Of Form)
     ''' <summary>Texts of the message boxes that were answered, in order.</summary>
@@ -20,29 +20,22 @@ Public Class UiDriver
 
     ''' <summary>Queues an answer for the next open form of type T.</summary>
     Public Sub Answer(Of T As Form)(ByVal act As Action(Of T))
-        _answers.Add(Function(f As Form)
-                         If TypeOf f Is T Then act(DirectCast(f, T)) : Return True
-                         Return False
-                     End Function)
+        _answers.Add(Tuple.Create(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) TypeOf f Is T, Sub(f) act(DirectCast(f, T))))
     End Sub
 
     ''' <summary>Queues a click on the button captioned <paramref name="button"/> of the next message box.</summary>
     Public Sub AnswerMessage(Optional ByVal button As String = "OK")
-        _answers.Add(Function(f As Form)
-                         If Not f.GetType().FullName.Contains("MessageBox") Then Return False
+        _answers.Add(Tuple.Create(Of Func(Of Form, Boolean), Action(Of Form))(
+                     Function(f) f.GetType().FullName.Contains("MessageBox"),
+                     Sub(f)
                          Messages.Add(String.Join(" ", AllControls(f).OfType(Of Label).Select(Function(l) l.Text)) & " " & MessageText(f))
-                         Dim b = AllControls(f).OfType(Of Button).First(Function(x) x.Text.Replace("&", "") = button)
-                         b.PerformClick()
-                         Return True
-                     End Function)
+                         AllControls(f).OfType(Of Button).First(Function(x) x.Text.Replace("&", "") = button).PerformClick()
+                     End Sub))
     End Sub
 
     ''' <summary>Queues an answer for the next open form whose type name is <paramref name="typeName"/>.</summary>
     Public Sub AnswerNamed(ByVal typeName As String, ByVal act As Action(Of Form))
-        _answers.Add(Function(f As Form)
-                         If f.GetType().Name <> typeName Then Return False
-                         act(f) : Return True
-                     End Function)
+        _answers.Add(Tuple.Create(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) f.GetType().Name = typeName, act))
     End Sub
 
     Public ReadOnly Property Pending As Integer
@@ -54,9 +47,12 @@ Public Class UiDriver
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Visible OrElse _handled.Contains(f) OrElse _answers.Count = 0 Then Continue For
-            If _answers(0)(f) Then
+            If _answers(0).Item1(f) Then
+                ' The answer runs after this tick returns, so a dialog it opens is answered in turn.
+                Dim act = _answers(0).Item2
                 _handled.Add(f)
                 _answers.RemoveAt(0)
+                f.BeginInvoke(act, f)
             End If
         Next
     End Sub
