@@ -395,10 +395,16 @@ Namespace Microsoft.Office.Interop.Excel
             End Select
         End Function
 
-        Public Function Offset(Optional ByVal RowOffset As Object = Nothing, Optional ByVal ColumnOffset As Object = Nothing) As Range
-            Dim dr = If(IsMissing(RowOffset), 0, CInt(RowOffset)), dc = If(IsMissing(ColumnOffset), 0, CInt(ColumnOffset))
-            Return New Range(_ws, _areas.Select(Function(x) New Area(x.R1 + dr, x.C1 + dc, x.R2 + dr, x.C2 + dc)))
-        End Function
+        ''' <summary>A property, as in the host: assigning to Offset(r, c) sets that range's Value.</summary>
+        Public Property Offset(Optional ByVal RowOffset As Object = Nothing, Optional ByVal ColumnOffset As Object = Nothing) As Object
+            Get
+                Dim dr = If(IsMissing(RowOffset), 0, CInt(RowOffset)), dc = If(IsMissing(ColumnOffset), 0, CInt(ColumnOffset))
+                Return New Range(_ws, _areas.Select(Function(x) New Area(x.R1 + dr, x.C1 + dc, x.R2 + dr, x.C2 + dc)))
+            End Get
+            Set(ByVal value As Object)
+                CType(Offset(RowOffset, ColumnOffset), Range).Value = value
+            End Set
+        End Property
 
         Public Function Resize(Optional ByVal RowSize As Object = Nothing, Optional ByVal ColumnSize As Object = Nothing) As Range
             Dim nr = If(IsMissing(RowSize), A.R2 - A.R1 + 1, CInt(RowSize)), nc = If(IsMissing(ColumnSize), A.C2 - A.C1 + 1, CInt(ColumnSize))
