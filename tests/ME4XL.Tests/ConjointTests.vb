@@ -134,7 +134,18 @@ Public Class ConjointTests
                                                                                  UiDriver.Find(Of Button)(f, "btnNext").PerformClick()
                                                                              End Sub)
                        End Sub
-            page({"Price", "Brand", "Size"})
+            ' Price is typed with a forced Decreasing preference ordering before it is added.
+            ui.Answer(Of ConjointLib.genStudyDesignTmplWizMain)(Sub(f)
+                                                                  UiDriver.Find(Of TextBox)(f, "tbEnterText").Text = "Price"
+                                                                  UiDriver.Find(Of CheckBox)(f, "cbForceOrdering").Checked = True
+                                                                  UiDriver.Find(Of ComboBox)(f, "cbOrdering").SelectedItem = "Decreasing"
+                                                                  UiDriver.Find(Of Button)(f, "btnAddToList").PerformClick()
+                                                                  For Each s In {"Brand", "Size"}
+                                                                      UiDriver.Find(Of TextBox)(f, "tbEnterText").Text = s
+                                                                      UiDriver.Find(Of Button)(f, "btnAddToList").PerformClick()
+                                                                  Next
+                                                                  UiDriver.Find(Of Button)(f, "btnNext").PerformClick()
+                                                              End Sub)
             page({"$10", "$20", "$30"})
             page({"Alpha", "Beta"})
             page({"Small", "Large"})
@@ -148,7 +159,9 @@ Public Class ConjointTests
             Assert.Equal("Conjoint Template", CType(app.ActiveWorkbook.Sheets(1), Excel.Worksheet).Name)
             Assert.Equal({"Price", "$10", "$20", "$30"}, {"B5", "C5", "D5", "E5"}.Select(Function(a) Cell(app, a)))
             Assert.Equal({"Size", "Small", "Large"}, {"B7", "C7", "D7"}.Select(Function(a) Cell(app, a)))
-            Assert.Equal({"Level 1", "Level 3", Nothing}, {"C4", "E4", "F4"}.Select(Function(a) Cell(app, a)))
+            ' The ordering column follows the last level column, one row per attribute.
+            Assert.Equal({"Level 1", "Level 3", "Ordering"}, {"C4", "E4", "F4"}.Select(Function(a) Cell(app, a)))
+            Assert.Equal({"Decreasing", "Unordered"}, {"F5", "F6"}.Select(Function(a) Cell(app, a)))
         End Using
     End Sub
 
