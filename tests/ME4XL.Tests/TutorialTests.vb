@@ -45,6 +45,17 @@ Public Class TutorialTests
         End Using
     End Sub
 
+    ' Help shows MExl.chm from the add-in's folder (Mono's Help.ShowHelp has no viewer and returns).
+    <Fact>
+    Public Sub HelpShowsTheHelpFileFromTheAddInFolder()
+        Using ui As New UiDriver()
+            Dim host As New AddInHost(ui)
+            host.Click("dolphinHelpCommandBarButton_Click")
+            Dim helpFile = GetType(ME4XL.Connect).GetField("helpFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(host.Connect)
+            Assert.Equal(ME4XL.InstallInfo.GetPath() & "MExl.chm", helpFile)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AboutValraRoOpensAndCloses()
         Using ui As New UiDriver()
