@@ -118,6 +118,37 @@ Public Class BassTests
         End Using
     End Sub
 
+    ' A non-numeric adoption goes to the missing-values dialog; cancelling it ends the fit with
+    ' nothing written.
+    <Fact>
+    Public Sub PastDataFitSendsANonNumericCellToTheMissingValuesDialog()
+        Dim app As New Excel.Application()
+        Using ui As New UiDriver()
+            Dim wb = NewTemplate(app, ui, 6, 2)
+            Dim ws = Sheet(wb, "BASS Template")
+            ws.Range("C3").Value = 1000
+            ws.Range("C19").Value = "n/a"
+            For r = 20 To 24 : ws.Range("C" & r).Value = 10 * r : Next
+            ui.Answer(Of ME4XL.frmBASSEstimatedPastData)(Sub(f)
+                                                           UiDriver.Find(Of CheckBox)(f, "chkGeneralizedBassModel").Checked = False
+                                                           UiDriver.Find(Of Button)(f, "btnNext").PerformClick()
+                                                       End Sub)
+            AnswerRange(ui)
+            AnswerRange(ui)
+            Dim shown As String = Nothing
+            ui.Answer(Of ME4XL.frmDataScreeningSelectTask)(Sub(f)
+                                                             shown = UiDriver.Find(Of Label)(f, "Label1").Text
+                                                             UiDriver.Find(Of Button)(f, "cmdCancel").PerformClick()
+                                                         End Sub)
+            Dim bass As New ME4XL.BassAnalysis()
+            bass.RunEstimatedPastData(app)
+            Assert.Equal(0, ui.Pending)
+            Assert.Contains("incomplete (1 rows affected)", shown)
+            Assert.Null(ws.Range("C12").Value)
+            Assert.Same(wb, app.ActiveWorkbook)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RunAnalysisForecastsEachScenarioByTheBassModel()
         Dim app As New Excel.Application()
