@@ -1215,18 +1215,19 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
     End Class
 
-    ''' <summary>Font of a range (stored through ClosedXML) or of a chart part (kept here).</summary>
-    Public Class Font
-        Private ReadOnly _r As Range
+    ''' <summary>What Font and Interior share: settings kept here, and handed on to the range's cell
+    ''' styles through ClosedXML when they belong to a range.</summary>
+    Public MustInherit Class RangeFormat
+        Friend ReadOnly _r As Range
         Private ReadOnly _v As New Dictionary(Of String, Object)
-        Friend Sub New(Optional r As Range = Nothing)
+        Friend Sub New(r As Range)
             _r = r
         End Sub
-        Private Function GetV(k As String, d As Object) As Object
+        Friend Function GetV(k As String, d As Object) As Object
             Dim o As Object = Nothing
             Return If(_v.TryGetValue(k, o), o, d)
         End Function
-        Private Sub SetV(k As String, v As Object, f As Action(Of IXLStyle))
+        Friend Sub SetV(k As String, v As Object, f As Action(Of IXLStyle))
             _v(k) = v
             If _r IsNot Nothing AndAlso f IsNot Nothing Then
                 Try
@@ -1234,6 +1235,14 @@ Namespace Microsoft.Office.Interop.Excel
                 Catch
                 End Try
             End If
+        End Sub
+    End Class
+
+    ''' <summary>Font of a range (stored through ClosedXML) or of a chart part (kept here).</summary>
+    Public Class Font
+        Inherits RangeFormat
+        Friend Sub New(Optional r As Range = Nothing)
+            MyBase.New(r)
         End Sub
         Public Property Bold As Object
             Get
@@ -1362,23 +1371,9 @@ Namespace Microsoft.Office.Interop.Excel
 
     ''' <summary>Fill of a range (stored through ClosedXML) or of a chart part (kept here).</summary>
     Public Class Interior
-        Private ReadOnly _r As Range
-        Private ReadOnly _v As New Dictionary(Of String, Object)
+        Inherits RangeFormat
         Friend Sub New(Optional r As Range = Nothing)
-            _r = r
-        End Sub
-        Private Function GetV(k As String, d As Object) As Object
-            Dim o As Object = Nothing
-            Return If(_v.TryGetValue(k, o), o, d)
-        End Function
-        Private Sub SetV(k As String, v As Object, f As Action(Of IXLStyle))
-            _v(k) = v
-            If _r IsNot Nothing AndAlso f IsNot Nothing Then
-                Try
-                    _r.ForEachStyle(f)
-                Catch
-                End Try
-            End If
+            MyBase.New(r)
         End Sub
         Public Property ColorIndex As Object
             Get
