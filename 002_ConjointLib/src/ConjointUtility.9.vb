@@ -527,10 +527,10 @@ Partial Public Class ConjointUtility
 
 
     ''' <summary>
-    ''' Single letters only: 1 gives A and 26 gives Z. Only columns 1 to 26 produce a valid address
-    ''' letter.
+    ''' Column letters: 1 gives A, 26 gives Z, 27 gives AA and 28 gives AB.
     ''' </summary>
     Public Shared Function ColNumToChar(ByVal colNum As Integer) As String
+        If colNum > 26 Then Return ColNumToChar((colNum - 1) \ 26) & ColNumToChar((colNum - 1) Mod 26 + 1)
         Return ChrW(AscW("A"c) + colNum - 1)
     End Function
 

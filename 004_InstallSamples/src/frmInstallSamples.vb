@@ -80,7 +80,7 @@ Public Class frmInstallSamples
             commondocs = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
         End Try
 
-        txtPath.Text = commondocs & "\My Marketing Engineering v2.0"
+        txtPath.Text = commondocs & Path.DirectorySeparatorChar & "My Marketing Engineering v2.0"
         dlgBrowser.SelectedPath = commondocs
 
         'Warn the user about Excel
@@ -132,9 +132,9 @@ Public Class frmInstallSamples
         Dim InstallPath As String = InstallInfo.GetPath
         Dim exists As Boolean = False
 
-        ' The trailing backslash lets later concatenations such as dir + "mymedir.exe" land inside
+        ' The trailing separator lets later concatenations such as dir + "mymedir.exe" land inside
         ' the folder.
-        Dim dir As String = txtPath.Text & "\"
+        Dim dir As String = txtPath.Text & Path.DirectorySeparatorChar
 
         If Not (Directory.Exists(dir)) Then
             If MessageBox.Show(dir & " does not exist.  Create it?", "Select Directory for Marketing Engineering Data Files", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then

@@ -650,10 +650,10 @@ Partial Public Class MNLAnalysis
                     dMax = dprobAlt(k)
 
                     For k = 0 To nUserSegs - 1
-                        ' Membership is summed over the written observations and divided by nObsE.
+                        ' Membership is summed over the nStep written observations and divided by nStep.
                         ' For example, 0.6, 0.8, 0.7 and 0.7 sum to 2.8, and 2.8 / 4 gives 0.7.
                         ' The predicted segment is the one with the largest sum.
-                        wks.Cells(nReturnRow + i, 3 + k).Value = dprobAlt(k) / nObsE
+                        wks.Cells(nReturnRow + i, 3 + k).Value = dprobAlt(k) / nStep
                         If dprobAlt(k) > dMax Then
                             h = k
                             dMax = dprobAlt(k)

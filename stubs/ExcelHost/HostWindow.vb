@@ -11,6 +11,8 @@ Public Module Program
     <STAThread>
     Public Sub Main(ByVal args() As String)
         Application.EnableVisualStyles()
+        ' The host shows an error that leaves a command or one of the add-in's forms, and goes on.
+        AddHandler Application.ThreadException, Sub(s, e) MessageBox.Show(e.Exception.Message, "Spreadsheet host", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Application.Run(New HostWindow(New Excel.Application(), args))
     End Sub
 End Module
@@ -121,6 +123,8 @@ Public Class HostWindow
     Private Sub BuildBooks()
         _building = True
         Try
+            ' Focus leaves the sheet tabs first: Mono's TabControl fails when the focused one is removed.
+            Books.Focus()
             Books.TabPages.Clear()
             For Each wb As Excel.Workbook In App.Workbooks
                 Dim page As New TabPage(wb.Name) With {.Tag = wb}

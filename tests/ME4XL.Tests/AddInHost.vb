@@ -15,6 +15,7 @@ Public Class AddInHost
 
     ''' <summary>Loads the add-in; the About dialog the licence check opens at every start is closed.</summary>
     Public Sub New(ByVal ui As UiDriver)
+        SeedInstallation()
         ui.Answer(Of ME4XL.frmAboutMEXL)(Sub(f) f.Close())
         Dim custom As Array = New Object() {}
         CType(Connect, IDTExtensibility2).OnConnection(App, ext_ConnectMode.ext_cm_AfterStartup, Nothing, custom)
@@ -35,6 +36,11 @@ Public Class AddInHost
     ''' <summary>Raises the Click of the handler's button, as a click on an enabled menu item does.</summary>
     Public Sub Click(ByVal handler As String)
         GetType(ME4XL.Connect).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Connect, New Object() {Button(handler), False})
+    End Sub
+
+    ''' <summary>The HKLM key that setup leaves: without it every start stops on the add-in's repair message.</summary>
+    Public Shared Sub SeedInstallation()
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey(ME4XL.InstallInfo.GetRegPath).Close()
     End Sub
 
     ''' <summary>Turns the tutorial reminder off (value "all"), or on again (Nothing).</summary>

@@ -34,26 +34,27 @@ Public Class ConjointTests
         Return CDbl(CType(app.ActiveWorkbook.Sheets(1), Excel.Worksheet).Range(address).Value)
     End Function
 
-    ' A study typed into a new workbook: Price and Brand with three levels, Size with two.
-    Private Shared Sub TypedDesign(ByVal app As Excel.Application)
+    ' A study typed into a new workbook from B5 on, an attribute and its levels in each row: by
+    ' default Price and Brand with three levels, Size with two (B5:E7).
+    Private Shared Sub TypedDesign(ByVal app As Excel.Application, ByVal rows As String()())
         Dim ws As Excel.Worksheet = app.Workbooks.Add().Sheets(1)
-        Dim rows = {({"Price", "$10", "$20", "$30"}), ({"Brand", "Alpha", "Beta", "Gamma"}), ({"Size", "Small", "Large", ""})}
-        For r = 0 To 2
-            For c = 0 To 3
+        For r = 0 To rows.Length - 1
+            For c = 0 To rows(r).Length - 1
                 ws.Cells(5 + r, 2 + c).Value = rows(r)(c)
             Next
         Next
     End Sub
 
     ' Create Data Collection Template on the typed design: ratings or self-explicated.
-    Private Shared Sub DataCollection(ByVal ui As UiDriver, ByVal h As AddInHost, ByVal method As String, ByVal respondents As Integer)
-        TypedDesign(h.App)
+    Private Shared Sub DataCollection(ByVal ui As UiDriver, ByVal h As AddInHost, ByVal method As String, ByVal respondents As Integer,
+                                      Optional ByVal design As String()() = Nothing, Optional ByVal address As String = "B5:E7")
+        TypedDesign(h.App, If(design, {({"Price", "$10", "$20", "$30"}), ({"Brand", "Alpha", "Beta", "Gamma"}), ({"Size", "Small", "Large", ""})}))
         ui.Answer(Of ConjointLib.frmGenDataCollTmpl)(Sub(f)
                                                        UiDriver.Find(Of RadioButton)(f, method).Checked = True
                                                        UiDriver.Find(Of NumericUpDown)(f, "numerNumResp").Value = respondents
                                                        UiDriver.Find(Of Button)(f, "Button7").PerformClick()
                                                    End Sub)
-        Range(ui, "B5:E7")
+        Range(ui, address)
         h.Click("conjDataCollectTmplButton_Click")
     End Sub
 
@@ -185,6 +186,23 @@ Public Class ConjointTests
             Assert.Equal(9, pairs.Count)
             Assert.Equal(1, pairs.Distinct().Count())
             Assert.Equal({"Respondent 1", "Respondent 3"}, {"B21", "B23"}.Select(Function(a) Cell(app, a)))
+        End Using
+    End Sub
+
+    ' A design of 4 x 2 x 4 levels needs 25 bundles: the ranges saved for the next jobs reach
+    ' past column Z, to AA.
+    <Fact>
+    Public Sub BundlesPastColumnZAreSavedWithTwoLetterColumns()
+        Using ui As New UiDriver()
+            Dim h = Host(ui)
+            DataCollection(ui, h, "rbRatings", 4, {({"Price", "$10", "$20", "$30", "$40"}), ({"Brand", "Alpha", "Beta", "", ""}), ({"Size", "S", "M", "L", "XL"})}, "B5:F7")
+            Assert.Equal(0, ui.Pending)
+            Dim hidden As Excel.Worksheet = h.App.ActiveWorkbook.Worksheets("me_conjoint_hidden")
+            Dim bundles = CStr(hidden.Cells.Find("bundles").Offset(0, 1).Value)
+            Assert.Equal("$B$12:$AA$15", bundles)
+            Assert.Equal("$B$20:$AA$24", CStr(hidden.Cells.Find("ratings").Offset(0, 1).Value))
+            ' The host reads the address back: a label column and the 25 bundles.
+            Assert.Equal(26, CType(h.App.ActiveWorkbook.Sheets(1), Excel.Worksheet).Range(bundles).Columns.Count)
         End Using
     End Sub
 

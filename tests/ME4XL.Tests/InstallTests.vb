@@ -1,5 +1,6 @@
 Imports System.Configuration.Install
 Imports System.Diagnostics
+Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
 Imports InstallLibrary
 Imports Microsoft.Win32
@@ -45,6 +46,31 @@ Public Class InstallTests
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
     End Sub
 
+    <DllImport("libc")> Private Shared Function open(ByVal path As String, ByVal flags As Integer, ByVal mode As Integer) As Integer
+    End Function
+    <DllImport("libc")> Private Shared Function dup(ByVal fd As Integer) As Integer
+    End Function
+    <DllImport("libc")> Private Shared Function dup2(ByVal fd As Integer, ByVal fd2 As Integer) As Integer
+    End Function
+    <DllImport("libc")> Private Shared Function close(ByVal fd As Integer) As Integer
+    End Function
+
+    ' Runs act with this process's standard output, which a program it starts writes to, going
+    ' into a file; returns what was written there.
+    Private Shared Function Output(ByVal act As Action) As String
+        Dim file = Path.GetTempFileName()
+        Dim saved = dup(1), fd = open(file, &H241, &H1B6)   ' O_WRONLY | O_CREAT | O_TRUNC, 0666
+        dup2(fd, 1)
+        Try
+            act()
+        Finally
+            dup2(saved, 1)
+            close(fd)
+            close(saved)
+        End Try
+        Return IO.File.ReadAllText(file)
+    End Function
+
     Private Shared Function NewFolder() As String
         Return Path.Combine(Path.GetTempPath(), "mesamples" & Guid.NewGuid().ToString("N"))
     End Function
@@ -54,16 +80,20 @@ Public Class InstallTests
         Dim folder = NewFolder()
         SeedAddInRegistry()
         Try
+            Dim archiveSaid As String
             Using ui As New UiDriver()
                 ui.AnswerMessage("Yes")
-                ClickOnInstallSamples(folder, "btnOK")
+                archiveSaid = Output(Sub() ClickOnInstallSamples(folder, "btnOK"))
                 Assert.Equal(0, ui.Pending)
                 Assert.Single(ui.Messages)
-                Assert.EndsWith(folder & "\ does not exist.  Create it?", ui.Messages(0))
+                Assert.EndsWith(folder & "/ does not exist.  Create it?", ui.Messages(0))
             End Using
             Assert.True(Directory.Exists(folder))
             Assert.False(File.Exists(Path.Combine(folder, "mymedir.exe")))   ' copied, run, removed
-            Assert.Equal("TargetPath=" & folder & "\", File.ReadAllLines(ShortcutDir & "My Marketing Engineering.lnk")(0))
+            ' The archive ran /Y in the chosen folder.
+            Assert.Contains("mymedir.exe /Y: ", archiveSaid)
+            Assert.Contains("unpacked into " & folder, archiveSaid)
+            Assert.Equal("TargetPath=" & folder & "/", File.ReadAllLines(ShortcutDir & "My Marketing Engineering.lnk")(0))
             Assert.Equal("TargetPath=http://www.valraro.biz/", File.ReadAllLines(ShortcutDir & "Marketing Engineering for Excel Website.lnk")(0))
             AssertAddInRegistryFixed()
         Finally

@@ -52,8 +52,9 @@ Public Class LicensingTests
         If clickError IsNot Nothing Then Throw New Exception("The click failed", clickError)
     End Sub
 
-    ' Fills an activation form, clicks Activate, and after the message it shows, Cancel.
-    Private Shared Sub Activate(ByVal ui As UiDriver, ByVal formName As String, ByVal fields As Dictionary(Of String, String))
+    ' Fills an activation form, clicks Activate, and after the message it shows, Cancel; saveAs
+    ' answers the licence path dialog that a network licence ID opens first.
+    Private Shared Sub Activate(ByVal ui As UiDriver, ByVal formName As String, ByVal fields As Dictionary(Of String, String), Optional ByVal saveAs As Action(Of Form) = Nothing)
         ui.AnswerNamed(formName, Sub(f) f.BeginInvoke(New MethodInvoker(Sub()
                                                                             For Each kv In fields
                                                                                 UiDriver.Find(Of Control)(f, kv.Key).Text = kv.Value
@@ -61,6 +62,7 @@ Public Class LicensingTests
                                                                             UiDriver.Find(Of Button)(f, "btnActivate").PerformClick()
                                                                             UiDriver.Find(Of Button)(f, "btnCancel").PerformClick()
                                                                         End Sub)))
+        If saveAs IsNot Nothing Then ui.AnswerNamed("frmLicenseSaveAs", saveAs)
         ui.AnswerMessage()
     End Sub
 
@@ -95,6 +97,36 @@ Public Class LicensingTests
             Assert.Equal(0, ui.Pending)
             Assert.Contains("The license was not activated.  Error: (3)The license server refused to activate license ID 123456.", ui.Messages.Single())
         End Using
+    End Sub
+
+    ' A network licence ID ("U" and digits) asks first where the shared licence file lies; the
+    ' add-in then starts InstallSamples.exe /cplicloc from its own folder, which copies that
+    ' location to HKLM (here a machine registry of the test's own), and activation goes on.
+    <Fact>
+    Public Sub NetworkLicenceIdHasItsLocationCopiedToTheMachine()
+        Dim machine = Path.Combine(Path.GetTempPath(), "machine" & Guid.NewGuid().ToString("N"))
+        Dim location As String = Nothing
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", machine)
+        Try
+            Using ui As New UiDriver()
+                Dim addIn = StartAddIn(ui, Sub(f)
+                                           End Sub)
+                AnswerAbout(ui, "btnActivateOnline")
+                Activate(ui, "SWKfrmActivateOnline", New Dictionary(Of String, String) From {{"txtLicenseID", "U12345"}, {"txtPassword", "pass word"}, {"txtEmail", "user@example.com"}},
+                         Sub(f)
+                             location = UiDriver.Find(Of TextBox)(f, "txtSavePath").Text
+                             UiDriver.Find(Of Button)(f, "btnOK").PerformClick()
+                         End Sub)
+                ClickAbout(addIn)
+                StopAddIn(addIn)
+                Assert.Equal(0, ui.Pending)
+                Assert.Contains("The license server refused to activate license ID 12345.", ui.Messages.Single())
+            End Using
+            Assert.Contains(">" & location & "<", File.ReadAllText(Path.Combine(machine, "LocalMachine", "software", "valraro", "values.xml")))
+        Finally
+            Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Nothing)
+            Registry.CurrentUser.OpenSubKey(ME4XL.InstallInfo.GetRegPath, True).DeleteValue("LicenseLocation", False)
+        End Try
     End Sub
 
     <Fact>

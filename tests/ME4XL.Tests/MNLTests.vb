@@ -39,11 +39,17 @@ Public Class MNLTests
         Return DirectCast(_app.ActiveWorkbook.Worksheets("Customer Choice Template"), Excel.Worksheet)
     End Function
 
-    ' Run Analysis on the selected range with the given number of latent segments at most; the
-    ' given number of message boxes is answered with OK.
-    Private Sub RunAnalysis(ByVal segments As Integer, ByVal address As String, ByVal messages As Integer)
+    ' Run Analysis on the selected range with the given number of latent segments at most, and
+    ' the last case of each respondent held out if asked; the given number of message boxes is
+    ' answered with OK.
+    Private Sub RunAnalysis(ByVal segments As Integer, ByVal address As String, ByVal messages As Integer, Optional ByVal lastCaseHeldOut As Boolean = False)
         _ui.Answer(Of ME4XL.frmMNLAnalysis)(Sub(f)
                                                UiDriver.Find(Of NumericUpDown)(f, "numLatentSegMax").Value = segments
+                                               If lastCaseHeldOut Then
+                                                   UiDriver.Find(Of CheckBox)(f, "chk_MoreCases").Checked = True
+                                                   UiDriver.Find(Of CheckBox)(f, "chk_HoldOutSample").Checked = True
+                                                   UiDriver.Find(Of RadioButton)(f, "rd_LastCase").Checked = True
+                                               End If
                                                UiDriver.Find(Of Button)(f, "cmd_Next").PerformClick()
                                            End Sub)
         _ui.AnswerNamed("RangeInputDialog", Sub(f)
@@ -106,11 +112,11 @@ Public Class MNLTests
         Assert.Contains("$B$4:$G$12", CStr(hidden.Cells.Find("Choice Cell Range").Offset(0, 1).Value))
     End Sub
 
-    <Fact>
-    Public Sub RunAnalysisEstimatesTheLatentClassLogit()
-        ' 12 respondents, 4 cases of 3 alternatives: the best Quality is chosen, but in every third
-        ' case the second best; Price takes no part.
-        Const nResp As Integer = 12, nCases As Integer = 4, nAlts As Integer = 3
+    Private Const nResp As Integer = 12, nCases As Integer = 4, nAlts As Integer = 3
+
+    ' 12 respondents, 4 cases of 3 alternatives (rows 5 to 148): the best Quality is chosen, but in
+    ' every third case the second best; Price takes no part.
+    Private Sub ChoiceData()
         Dim ws = SimpleTemplate(nResp, nCases, nAlts, 2)
         ws.Range("F4").Value = "Quality"
         ws.Range("G4").Value = "Price"
@@ -134,6 +140,11 @@ Public Class MNLTests
                 Next
             Next
         Next
+    End Sub
+
+    <Fact>
+    Public Sub RunAnalysisEstimatesTheLatentClassLogit()
+        ChoiceData()
         Dim template = _app.ActiveWorkbook
         ' two segments at most: the note on small segments comes first
         RunAnalysis(2, "'Customer Choice Template'!$B$4:$G$148", 1)
@@ -164,6 +175,20 @@ Public Class MNLTests
         Next
         Assert.Equal("*", lc.Offset(4, 5).Value)
         Assert.Equal(1, Enumerable.Range(3, 2).Count(Function(k) CStr(lc.Offset(k, 4).Value) = "*"))
+    End Sub
+
+    ' With the last case of each respondent held out, a respondent's segment memberships are
+    ' those of that one case, and add up to 1.
+    <Fact>
+    Public Sub HeldOutLastCaseMembershipsAddUpToOne()
+        ChoiceData()
+        RunAnalysis(2, "'Customer Choice Template'!$B$4:$G$148", 1, True)
+        Dim members = DirectCast(_app.ActiveWorkbook.Worksheets("Segment Membership"), Excel.Worksheet)
+        Assert.Equal("Segment 2 probability", members.Range("D4").Value)
+        For r = 0 To nResp - 1
+            Assert.Equal("Customer " & (r + 1), members.Cells(5 + r, 2).Value)
+            Assert.Equal(1.0, CDbl(members.Cells(5 + r, 3).Value) + CDbl(members.Cells(5 + r, 4).Value), 9)
+        Next
     End Sub
 
     <Fact>

@@ -10,6 +10,8 @@ Public Class UiDriver
     Private ReadOnly _answers As New List(Of Tuple(Of Func(Of Form, Boolean), Action(Of Form)))
     Private ReadOnly _timer As New Timer With {.Interval = 150}
     Private ReadOnly _handled As New HashSet(Of Form)
+    Private ReadOnly _shown As New Dictionary(Of Form, Date)
+    Private ReadOnly _unanswered As New List(Of String)
     ''' <summary>Texts of the message boxes that were answered, in order.</summary>
     Public ReadOnly Messages As New List(Of String)
 
@@ -46,13 +48,22 @@ Public Class UiDriver
 
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Visible OrElse _handled.Contains(f) OrElse _answers.Count = 0 Then Continue For
-            If _answers(0).Item1(f) Then
+            If Not f.Visible OrElse _handled.Contains(f) Then Continue For
+            If _answers.Count > 0 AndAlso _answers(0).Item1(f) Then
                 ' The answer runs after this tick returns, so a dialog it opens is answered in turn.
                 Dim act = _answers(0).Item2
                 _handled.Add(f)
                 _answers.RemoveAt(0)
                 f.BeginInvoke(act, f)
+            ElseIf f.Modal Then
+                ' A modal dialog that no answer takes would hold the test for ever: after a minute
+                ' it is closed, and Dispose fails the test.
+                If Not _shown.ContainsKey(f) Then _shown(f) = Date.Now
+                If Date.Now - _shown(f) > TimeSpan.FromMinutes(1) Then
+                    _handled.Add(f)
+                    _unanswered.Add(f.Text)
+                    f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+                End If
             End If
         Next
     End Sub
@@ -75,5 +86,6 @@ Public Class UiDriver
     Public Sub Dispose() Implements IDisposable.Dispose
         _timer.Stop()
         _timer.Dispose()
+        If _unanswered.Count > 0 Then Throw New Xunit.Sdk.XunitException("Dialogs that no answer took were closed: " & String.Join(", ", _unanswered))
     End Sub
 End Class
