@@ -61,7 +61,7 @@ Public Class UiDriver
                 If Not _shown.ContainsKey(f) Then _shown(f) = Date.Now
                 If Date.Now - _shown(f) > TimeSpan.FromMinutes(1) Then
                     _handled.Add(f)
-                    _unanswered.Add(f.Text)
+                    _unanswered.Add(Trim(f.Text & " " & MessageText(f)))
                     f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
                 End If
             End If
