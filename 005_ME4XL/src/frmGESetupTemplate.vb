@@ -1,33 +1,18 @@
+''' <summary>
+''' The first dialog of the GE Portfolio Matrix Create Template: the Customer Lifetime Value one
+''' (frmCLVTemplateMain, the assistant or the simple form) with its own captions and help topic.
+''' </summary>
 Public Class frmGESetupTemplate
+    Inherits frmCLVTemplateMain
 
     Public Sub New()
         MyBase.New()
-
-        'This call is required by the Windows Form Designer.
-        InitializeComponent()
-
-        'Add any initialization after the InitializeComponent() call
-
-    End Sub
-
-    ''' <summary>
-    ''' Starts False, but InitializeComponent checks rd_Yes, raising CheckedChanged, so a new form
-    ''' reports True.
-    ''' </summary>
-    Public bInterActiveAssistant As Boolean = False
-    Private Sub rd_Yes_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rd_Yes.CheckedChanged
-        bInterActiveAssistant = True
-    End Sub
-
-    Private Sub rd_No_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles rd_No.CheckedChanged
-        bInterActiveAssistant = False
-    End Sub
-
-    Private Sub frmGESetupTemplate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim objInstallInfo As ME4XL.InstallInfo
-        objInstallInfo = New InstallInfo
-        ' The designer sets only the help topic; the help file itself is attached at load.
-        HelpProvider4Me.HelpNamespace = objInstallInfo.GetPath(False) & "MExl.chm"
+        Label4.Text = "Please select how you would like to create the GE Portfolio Matrix Template."
+        Label1.Text = "Would you like to use the Interactive Assistant to create a GE portfolio matrix " & _
+            "template?"
+        HelpProvider4Me.SetHelpKeyword(Me, "GE\Create_Template\Creating_Templates.htm")
+        Name = "frmGESetupTemplate"
+        Text = "Create GE Template"
     End Sub
 
 End Class
