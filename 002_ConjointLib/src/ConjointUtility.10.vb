@@ -351,7 +351,7 @@ Partial Public Class ConjointUtility
         Dim startCol As Integer = 1
         ' A "Market Share" label in the first cell is skipped, so 5 columns with the label give 4
         ' shares in data(0) to data(3).
-        If range.Cells(1, 1).Value() = "Market Share" Then
+        If CType(range.Cells(1, 1).Value(), String) = "Market Share" Then
             startCol = startCol + 1
         End If
 
