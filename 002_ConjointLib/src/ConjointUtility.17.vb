@@ -247,13 +247,14 @@ Partial Public Class ConjointUtility
 
     SLOTS = 0
 
-    Dim sr1 As System.IO.StreamReader
-    Dim sr2 As System.IO.StreamReader
+    Dim sr1 As System.IO.StreamReader = Nothing
+    Dim sr2 As System.IO.StreamReader = Nothing
     Dim strLine1 As String
     Dim strLine2 As String
     Dim splitStr1() As String
     Dim index As Integer
 
+    Try
     sr1 = System.IO.File.OpenText(theNewProducts)
     sr2 = System.IO.File.OpenText(theOptimal)
     strLine1 = sr1.ReadLine()
@@ -289,9 +290,10 @@ Partial Public Class ConjointUtility
 
     Loop
 
-
-    sr1.Close()
-    sr2.Close()
+    Finally
+      If sr1 IsNot Nothing Then sr1.Close()
+      If sr2 IsNot Nothing Then sr2.Close()
+    End Try
 
     ' No line was read, so the ByRef outputs are left untouched.
     If SLOTS = 0 Then
