@@ -136,7 +136,7 @@ Partial Public Class ConjointUtility
             'format cells as text since they might be 1 and 0's found on ChooseDesign's from CBC difficulties
             usedRange.NumberFormat = "@"
             usedRange.VerticalAlignment = Constants.xlCenter
-            usedRange.Columns(0).HorizontalAlignment = Constants.xlCenter
+            usedRange.Columns(1).HorizontalAlignment = Constants.xlCenter
         Catch ex As Exception
             Trace.WriteLine("CU_WSDO00800: failed to handle formatting.  Continuing with output. " & ex.Message)
         End Try
