@@ -88,7 +88,7 @@ Partial Public Class ConjointUtility
         For i = 0 To study.getNumAttributes - 1
             r.Offset(i, -1).Value = study.getAttribute(i)
             r.Offset(i, -1).Locked = False
-            r.Offset(-1, i).WrapText = True
+            r.Offset(i, -1).WrapText = True
         Next
 
         'set up formatting for inclusion too
