@@ -174,9 +174,8 @@ Partial Public Class ConjointUtility
         ' The application is late-bound, so ActiveWorkbook is resolved at run time and is not
         ' checked before this call.
         WriteRangeToHiddenSheet(applicationObject.ActiveWorkbook(), "revenue potential", sheet.Range( _
-            firstRevenueCell.Offset(0, numLevels + 6), _
-            sheet.Range(firstRevenueCell.Offset(0, numLevels + 6), _
-                firstRevenueCell.Offset(0, numLevels + 6 + study.getNumAttributes() - 1))))
+            firstRevenueCell.Offset(-1, -1), _
+            firstRevenueCell.Offset(study.getNumAttributes() - 1, numLevels - 1)))
 
         ' The caller gets the first attribute-name cell, to the left of the first grid row.
         startingCell = firstRevenueCell.Offset(0, -1)
