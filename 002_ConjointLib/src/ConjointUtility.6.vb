@@ -124,6 +124,8 @@ Partial Public Class ConjointUtility
         Trace.WriteLine("    Conjoint:  creating Data Collection Template")
         Trace.Flush()
 
+        Try
+
         ' Default to showing the options from the last run of the add-in
         previousResponse = ReadNumberFromHiddenSheet(applicationObject.ActiveWorkbook, "method")
         ' 1 means ratings and 0 means self-explicated; with nothing stored, ratings is the
@@ -279,9 +281,11 @@ Partial Public Class ConjointUtility
             End If
         End If
 
-        ' Every early exit above disposes the dialog itself; this covers the normal path and a
-        ' cancelled dialog.
+        Finally
+        ' Every early exit above disposes the dialog itself; this covers the normal path, a
+        ' cancelled dialog and any error.
         MyDialog.Dispose()
+        End Try
 
     End Sub
 
