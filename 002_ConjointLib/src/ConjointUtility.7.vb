@@ -243,7 +243,7 @@ Partial Public Class ConjointUtility
                 If (shouldUseOrdering(objStudyDesign, dlgUserinput.chkOrdering.Checked)) Then
                     WriteNumberToHiddenSheet(applicationObject.ActiveWorkbook, "ordering", 1)
 
-                    WriteStudyDesignOrdering(applicationObject, objUtilityWorkbook.Sheets(1), objStudyDesign, -1, 6, True, objInputRange)
+                    WriteStudyDesignOrdering(applicationObject, objUtilityWorkbook.Sheets(2), objStudyDesign, -1, 6, True, objInputRange)
                 Else
                     WriteNumberToHiddenSheet(applicationObject.ActiveWorkbook, "ordering", 0)
                 End If
