@@ -12,7 +12,7 @@ Partial Public Class ConjointUtility
     ''' no workbook created.
     ''' </summary>
     Public Shared Sub RunAnalysis(ByVal applicationObject As Object, ByVal bDemo As Boolean) 'It was passed as an object so it would also work with Word.
-        Dim frmAnalysis As New frmAnalysisOpts
+        Using frmAnalysis As New frmAnalysisOpts
         Dim sd As New ConjointLib.StudyDesign
         Dim dStudyDesign As Object
         Dim wbNew As Object
@@ -110,10 +110,10 @@ Partial Public Class ConjointUtility
 
             If frmAnalysis.chkFirsCol.Checked Then
                 WriteNumberToHiddenSheet(CType(applicationObject.ActiveWorkbook, Excel.Workbook), "analysis first col", 1)
-                WriteDoubleToHiddenSheet(CType(applicationObject.ActiveWorkbook, Excel.Workbook), "BaseRevenue", sd.m_BaseRevenue)
             Else
                 WriteNumberToHiddenSheet(CType(applicationObject.ActiveWorkbook, Excel.Workbook), "analysis first col", 0)
             End If
+            WriteDoubleToHiddenSheet(CType(applicationObject.ActiveWorkbook, Excel.Workbook), "BaseRevenue", sd.m_BaseRevenue)
 
             If frmAnalysis.chkLastCol.Checked Then
                 WriteNumberToHiddenSheet(CType(applicationObject.ActiveWorkbook, Excel.Workbook), "analysis last col", 1)
@@ -478,5 +478,6 @@ Partial Public Class ConjointUtility
             MsgBox("Error generating charts: " + ex.Message, MsgBoxStyle.Exclamation, "Conjoint Analysis")
         End Try
 
+        End Using
     End Sub
 End Class
