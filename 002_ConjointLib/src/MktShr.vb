@@ -132,8 +132,8 @@ Public Class MktShr
             mktshrNative(ierr, _
                    m_Ityp, _
                    iprfValue, _
-                   m_ExistingProducts, _
                    m_NewProducts, _
+                   m_ExistingProducts, _
                    m_ForInp, _
                    m_Partworths, _
                    m_Output, _

@@ -1,6 +1,6 @@
 /* Stands in for MKTSHR.dll's mktshr, called by MktShr.rawRunMktShr (ConjointLib, through
  * ConjointUtility.RunMktShr) to simulate market shares from the respondents' part-worths.
- * The caller hands the existing-products file in the first product slot and the new-products file
+ * The caller hands the new-products file in the first product slot and the existing-products file
  * in the second:
  *   existing: one product a line, "l0 l1 .. l(n-1) " (0-based levels), followed by its actual share
  *             as a fraction (0.25) when actual shares were given;
@@ -140,7 +140,7 @@ static double alpha_sse(const double *util, long np, int n, const float *w, doub
     return e;
 }
 
-void mktshr(int64_t *ierr, int64_t *ityp, int64_t *iprf, const char *exist_file, const char *new_file,
+void mktshr(int64_t *ierr, int64_t *ityp, int64_t *iprf, const char *new_file, const char *exist_file,
             const char *forinp, const char *part_worth, const char *out, float *pwgts, int64_t *np,
             float *pwmatrix, int64_t *nprt, int64_t *base_pot_pkg)
 {
