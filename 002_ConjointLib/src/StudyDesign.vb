@@ -317,6 +317,10 @@ Public Class StudyDesign
             Dim attribInc As ArrayList = CType(m_LevelInclusions(attrib), ArrayList)
             m_LevelInclusions(attrib) = m_LevelInclusions(attrib - 1)
             m_LevelInclusions(attrib - 1) = attribInc
+
+            Dim attribBlank As Boolean = CType(m_BlankLevelAdded(attrib), Boolean)
+            m_BlankLevelAdded(attrib) = m_BlankLevelAdded(attrib - 1)
+            m_BlankLevelAdded(attrib - 1) = attribBlank
         End If
     End Sub
 
@@ -349,6 +353,10 @@ Public Class StudyDesign
             Dim attribInc As ArrayList = CType(m_LevelInclusions(attrib), ArrayList)
             m_LevelInclusions(attrib) = m_LevelInclusions(attrib + 1)
             m_LevelInclusions(attrib + 1) = attribInc
+
+            Dim attribBlank As Boolean = CType(m_BlankLevelAdded(attrib), Boolean)
+            m_BlankLevelAdded(attrib) = m_BlankLevelAdded(attrib + 1)
+            m_BlankLevelAdded(attrib + 1) = attribBlank
         End If
     End Sub
 
@@ -404,6 +412,7 @@ Public Class StudyDesign
             m_Levels.RemoveAt(attrib)
             m_RevenuePotentials.RemoveAt(attrib)
             m_LevelInclusions.RemoveAt(attrib)
+            m_BlankLevelAdded.RemoveAt(attrib)
         Catch ex As SystemException
             Trace.WriteLine("Failed at CL:SD:AD: " & ex.Message)
             If ex.InnerException IsNot Nothing Then
