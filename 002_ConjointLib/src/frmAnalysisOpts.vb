@@ -103,9 +103,9 @@ Public Class frmAnalysisOpts
       End If
       iMarketShares = ConjointUtility.ReadNumberFromHiddenSheet(applicationObject.ActiveWorkbook, "analysis market shares")
       If iMarketShares = -999 Then
-        chkMarketShares.Checked = False
+        chkMarketShares.Checked = rbAlphaRule.Checked
       ElseIf iMarketShares = 0 Then
-        chkMarketShares.Checked = False
+        chkMarketShares.Checked = rbAlphaRule.Checked
       ElseIf iMarketShares = 1 Then
         chkMarketShares.Checked = True
       End If
