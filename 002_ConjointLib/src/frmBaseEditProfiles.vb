@@ -362,6 +362,7 @@ Public Class frmBaseEditProfiles
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
     End Sub
 
 End Class
