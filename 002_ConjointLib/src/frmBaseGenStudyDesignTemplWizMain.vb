@@ -81,6 +81,7 @@ Public Class frmBaseGenStudyDesignTemplWizMain
         ' Setting the index raises SelectedIndexChanged, so orderingSelChanged already runs during
         ' load.
         cbOrdering.SelectedIndex = 1
+        MyBase.OnLoad(e)
     End Sub
 
 
