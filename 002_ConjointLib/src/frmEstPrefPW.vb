@@ -24,5 +24,6 @@ Public Class frmEstPrefPW
     ''' </summary>
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
     End Sub
 End Class
