@@ -85,6 +85,7 @@ Partial Public Class frmGenAnalysisTmplOpts
 
   Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
     HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+    MyBase.OnLoad(e)
   End Sub
 
   Private Sub UpdateBaseRevenueEnabled()
