@@ -10,5 +10,6 @@ Public Class frmGenDataCollTmpl
         ' The designer sets the help topic keyword and navigator; this supplies the help file they
         ' are looked up in.
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
     End Sub
 End Class
