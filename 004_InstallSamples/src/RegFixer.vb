@@ -123,39 +123,43 @@ Public Class RegFixer
     ''' Try, so a missing key or denied access stops only that one.
     ''' </summary>
     Public Shared Sub FixResiliency()
-        Dim regProbe As Microsoft.Win32.RegistryKey
+        Dim regProbe As Microsoft.Win32.RegistryKey = Nothing
 
         'Always check HKLM and HKCU
         Try
             regProbe = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(Resi11Loc, True)
             regProbe.DeleteSubKeyTree("Resiliency")
-            regProbe.Close()
         Catch ex As Exception
 
+        Finally
+            If regProbe IsNot Nothing Then regProbe.Close()
         End Try
 
         Try
             regProbe = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Resi11Loc, True)
             regProbe.DeleteSubKeyTree("Resiliency")
-            regProbe.Close()
         Catch ex As Exception
 
+        Finally
+            If regProbe IsNot Nothing Then regProbe.Close()
         End Try
 
         Try
             regProbe = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(Resi12Loc, True)
             regProbe.DeleteSubKeyTree("Resiliency")
-            regProbe.Close()
         Catch ex As Exception
 
+        Finally
+            If regProbe IsNot Nothing Then regProbe.Close()
         End Try
 
         Try
             regProbe = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Resi12Loc, True)
             regProbe.DeleteSubKeyTree("Resiliency")
-            regProbe.Close()
         Catch ex As Exception
 
+        Finally
+            If regProbe IsNot Nothing Then regProbe.Close()
         End Try
     End Sub
 
