@@ -20,6 +20,7 @@ Partial Public Class BassAnalysis
     ''' </summary>
     Public Sub RunAnalysis(ByVal applicationObject As Object, ByVal pbDemo As Boolean)
         bDemo = pbDemo
+        Dim dlg As frmBASSAnalysis = Nothing
 
         Try
 
@@ -37,7 +38,7 @@ Partial Public Class BassAnalysis
                 Exit Sub
             End If
 
-            Dim dlg As New frmBASSAnalysis
+            dlg = New frmBASSAnalysis
             ' A read-only workbook cannot keep saved choices, so the option is disabled in the
             ' dialog and skipped again when saving below.
             Dim bReadOnly As Boolean = xlWB.ReadOnly
@@ -446,7 +447,9 @@ Partial Public Class BassAnalysis
                     SelBASSPref.PastData = 1
                 End If
                 SelBASSPref.NumOfForecastingScenario = dlg.numForecastPeriods.Value
-                SelBASSPref.NumOfPastPeriods = _rngBassPastData.Rows.Count
+                If Not IsNothing(_rngBassPastData) Then
+                    SelBASSPref.NumOfPastPeriods = _rngBassPastData.Rows.Count
+                End If
                 ' The p, q and market potential values are stored only for options that are
                 ' checked. Unchecked options record "0" and keep no value.
                 If dlg.chkVaryParameters.Checked Then
@@ -502,6 +505,9 @@ Partial Public Class BassAnalysis
         Finally
             ' This also runs on every early Exit Sub inside the Try, so screen updating is
             ' restored on cancel paths too.
+            If Not IsNothing(dlg) Then
+                dlg.Dispose()
+            End If
             xlApp.ScreenUpdating = True
         End Try
     End Sub
