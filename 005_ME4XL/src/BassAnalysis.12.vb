@@ -27,6 +27,7 @@ Partial Public Class BassAnalysis
             Trace.WriteLine("    Failed adding workbook " & Now.ToString("H:mm:ss:ffff"))
             Trace.WriteLine(ex.ToString)
             Trace.Flush()
+            Throw
         End Try
         Trace.WriteLine("    Added workbook " & Now.ToString("H:mm:ss:ffff"))
         Trace.Flush()
