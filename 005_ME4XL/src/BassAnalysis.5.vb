@@ -24,9 +24,9 @@ Partial Public Class BassAnalysis
 
             savedObject = xlApp.ActiveWorkbook
 
-            Dim activeWS As Object = savedObject.ActiveSheet
-
             If Not Utils.ValidWB(savedObject) Then Exit Sub
+
+            Dim activeWS As Object = savedObject.ActiveSheet
 
             Dim frm As New frmBASSEstimateAnalogy
 
@@ -148,6 +148,7 @@ Partial Public Class BassAnalysis
 
             End If
         Catch ex As Exception
+            If Not IsNothing(xlApp) Then xlApp.ScreenUpdating = True
             System.Diagnostics.Trace.WriteLine("    Exception in BASSAnalogy::RunAnalogy:")
             System.Diagnostics.Trace.WriteLine(ex.ToString())
             System.Diagnostics.Trace.Flush()
