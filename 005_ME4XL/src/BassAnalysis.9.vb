@@ -220,13 +220,13 @@ Partial Public Class BassAnalysis
 
         '''' Constraint that p and q each lie between 0 and 1
         If params(0) < 0 Or params(0) > 1 Then
-            ' Here the penalty multiplies the error instead of adding to it.
-            sum *= _consWeight * Abs(params(0))
+            ' Here the penalty adds to the error, as in BassSum.
+            sum += _consWeight * Abs(params(0))
             _consWeight *= 1.1#
         End If
 
         If params(1) < 0 Or params(1) > 1 Then
-            sum *= _consWeight * Abs(params(1))
+            sum += _consWeight * Abs(params(1))
             _consWeight *= 1.1#
         End If
 
