@@ -172,8 +172,9 @@ Partial Public Class BassAnalysis
         Trace.WriteLine("    About to add workbook " _
         & Now.ToString("H:mm:ss:ffff"))
         Trace.Flush()
-        ' ScreenUpdating is set back to True only at the end of this routine.
+        ' ScreenUpdating is set back to True when this routine ends, even after an error.
         xlApp.ScreenUpdating = False
+        Try
         Try
             _wbTmpl = xlApp.Workbooks.Add
         Catch ex As Exception
@@ -181,6 +182,7 @@ Partial Public Class BassAnalysis
             & Now.ToString("H:mm:ss:ffff"))
             Trace.WriteLine(ex.ToString)
             Trace.Flush()
+            Throw
         End Try
         Trace.WriteLine("    Added workbook " _
             & Now.ToString("H:mm:ss:ffff"))
@@ -220,7 +222,9 @@ Partial Public Class BassAnalysis
         FormatTemplate()
         ' The hidden sheet is written after the visible template has been formatted.
         WriteCellRanges(_wksBASSHidden, BASSPref)
+        Finally
         xlApp.ScreenUpdating = True
+        End Try
     End Sub
 
 
