@@ -69,6 +69,7 @@ Partial Public Class Cluster
         ' File number 1 is closed first in case it was left open, so that FileOpen can reuse it.
         FileClose(1)
         FileOpen(1, theDiagFile, OpenMode.Input)
+        Try
         dateMarker = FileDateTime(theDiagFile)
         With applicationObject
             Dim startFactor As Boolean = False
@@ -82,35 +83,35 @@ Partial Public Class Cluster
                 theString = LineInput(1)
                 i = i + 1
                 If theString = " Diagnostics for factor analysis" Then
-                    ' i counts file lines and p counts sheet rows, so offset i - 1 is the header's
-                    ' own row only while no earlier line has been split into segments.
-                    applicationObject.Sheets("dia").Range("A1").Offset(i - 1, 0).Name = "FactorStart"
+                    ' p counts sheet rows written so far, so offset p is the header's own row even
+                    ' when an earlier line has been split into segments.
+                    applicationObject.Sheets("dia").Range("A1").Offset(p, 0).Name = "FactorStart"
                     startFactor = True
                 End If
                 If theString = " Diagnostics for the cluster analysis" Then
-                    applicationObject.Sheets("dia").Range("A1").Offset(i - 1, 0).Name = "ClusterStart"
+                    applicationObject.Sheets("dia").Range("A1").Offset(p, 0).Name = "ClusterStart"
                 End If
                 If theString = " Diagnostics for Discriminant Analysis" Then
-                    applicationObject.Sheets("dia").Range("A1").Offset(i - 1, 0).Name = "DiscriStart"
+                    applicationObject.Sheets("dia").Range("A1").Offset(p, 0).Name = "DiscriStart"
                     startDiscri = True
                 End If
                 If theString = " Means for each variable in each cluster:" Then
-                    applicationObject.Sheets("dia").Range("A1").Offset(i - 1, 0).Name = "mean00"
+                    applicationObject.Sheets("dia").Range("A1").Offset(p, 0).Name = "mean00"
                 End If
                 If theString = " Means for variables in each cluster" Then
                     ' This anchor sits four rows below the header, in the second column left by
                     ' the space split.
-                    applicationObject.Sheets("dia").Range("A1").Offset(i + 3, 1).Name = "mean01"
+                    applicationObject.Sheets("dia").Range("A1").Offset(p + 4, 1).Name = "mean01"
                 End If
                 If theString = " The following table lists the cluster number to which a row element" Then
                     ' Eight rows below the header, second column.
-                    applicationObject.Sheets("dia").Range("A1").Offset(i + 7, 1).Name = "Membership"
+                    applicationObject.Sheets("dia").Range("A1").Offset(p + 8, 1).Name = "Membership"
                 End If
                 If theString = " The following table lists the probabilities of each row element" Then
-                    applicationObject.Sheets("dia").Range("A1").Offset(i + 7, 1).Name = "MemberProbability"
+                    applicationObject.Sheets("dia").Range("A1").Offset(p + 8, 1).Name = "MemberProbability"
                 End If
                 If theString = " Correlation of variables with each significant discriminant function" Then
-                    applicationObject.Sheets("dia").Range("A1").Offset(i + 4, 1).Name = "DiscriFuncs"
+                    applicationObject.Sheets("dia").Range("A1").Offset(p + 5, 1).Name = "DiscriFuncs"
                     DiscriFuncsAvail = True
                 End If
                 If Left(theString, 1) = "=" Then theString = "'" & theString 'excel thinks that equals signs signify formulas
@@ -125,22 +126,21 @@ Partial Public Class Cluster
                         associatedText = Mid(theString, segOnset, 250)
                         overhang = 1
                         If associatedText <> "" Then
-                            ' overhang records how many characters past 250 were taken, so the
-                            ' next segment starts after them.
+                            ' overhang is one more than the number of characters past 250 that
+                            ' were taken, so the next segment starts after them.
                             Do While Right(associatedText, 1) <> " " AndAlso segOnset - 1 + Len(associatedText) < Len(theString) 'Stretch the string until a space or the end of the line is encountered.
                                 associatedText = Mid(theString, segOnset, 250 + overhang)
                                 overhang = overhang + 1
                             Loop
                             Do While Left(associatedText, 1) = " " 'No leading spaces!
                                 associatedText = Right(associatedText, Len(associatedText) - 1)
-                                overhang = overhang + 1
                             Loop
 
                         End If
                         applicationObject.ActiveWorkbook.Sheets("dia").Range("A1").Offset(p, 0).Value = associatedText 'variable p is used instead of (i+increment-1)
-                        ' Advances past the characters taken plus one, which skips the space the
+                        ' Advances past the characters taken, which include the space the
                         ' segment ended on.
-                        segOnset = segOnset + 250 + overhang
+                        segOnset = segOnset + 250 + overhang - 1
                         p = p + 1 'because if a break occurs in a line
                     Next
                     ' Once the segments are written, the write below adds an empty row after them.
@@ -328,6 +328,9 @@ Partial Public Class Cluster
             Trace.Flush()
 
         End With
+        Finally
+            FileClose(1)
+        End Try
 
     End Sub
 
