@@ -300,12 +300,13 @@ Partial Public Class CLVAnalysis
         Trace.Flush()
         'We need to put these in specific sheets
         Try
-            ' A failure is only traced; the code below still uses _wbAnalysis.
+            ' A failure is traced and then passed on to the caller.
             _wbAnalysis = xlApp.Workbooks.Add
         Catch ex
             Trace.WriteLine("    Failed adding workbook " & Now.ToString("H:mm:ss:ffff"))
             Trace.WriteLine(ex.ToString)
             Trace.Flush()
+            Throw
         End Try
         Trace.WriteLine("    Added workbook " & Now.ToString("H:mm:ss:ffff"))
         Trace.Flush()
