@@ -252,7 +252,7 @@ Partial Public Class CLVAnalysis
         Trace.WriteLine("       added Column headings text " + Now.ToString("H:mm:ss:ffff")) : Trace.Flush()
         ' The chart range covers the header row and the first three value rows: gross margins,
         ' marketing costs and net margins.
-        _ChartRngCustBaseLifetimeValue = _wksAnalysis.Range(Rng.Offset(_iRow, _iCol), Rng.Offset(_iRow + 3, _iCol + _iPeriods + 1))
+        _ChartRngCustBaseLifetimeValue = _wksAnalysis.Range(Rng.Offset(_iRow, _iCol), Rng.Offset(_iRow + 3, _iCol + _iPeriods))
         'Add the number formatting, currency
         FormatDataArea(_wksAnalysis.Range(Rng.Offset(_iRow + 1, _iCol), Rng.Offset(_iRow + 6, _iCol + _iPeriods)))
 
