@@ -179,11 +179,13 @@ Partial Public Class CLVAnalysis
         ' back on once the cell ranges have been written.
         xlApp.ScreenUpdating = False
         Try
+        Try
             _wbTmpl = xlApp.Workbooks.Add
         Catch ex As Exception
             Trace.WriteLine("    Failed adding workbook " & Now.ToString("H:mm:ss:ffff"))
             Trace.WriteLine(ex.ToString)
             Trace.Flush()
+            Throw
         End Try
         Trace.WriteLine("    Added workbook " & Now.ToString("H:mm:ss:ffff"))
         Trace.Flush()
@@ -230,7 +232,9 @@ Partial Public Class CLVAnalysis
 
 
 
-        xlApp.ScreenUpdating = True
+        Finally
+            xlApp.ScreenUpdating = True
+        End Try
 
     End Sub
 
