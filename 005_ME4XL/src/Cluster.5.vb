@@ -249,7 +249,7 @@ Partial Public Class Cluster
         '*************************************************************************************
         Dim temp As Double
         Dim mindist As Double
-        Dim clustTot(m) As Double
+        Dim clustTot(num) As Double
         Dim i As Integer, j As Integer, k As Integer, x As Integer
         ' step_ records how far the loops got, so the trace line in the Catch shows where the
         ' failure happened.
@@ -273,7 +273,7 @@ Partial Public Class Cluster
                 '-------------------------------------------------
                 step_ = 2
                 'compute total utilities for ith observation
-                For i = 0 To m
+                For i = 0 To num
                     ' for each cluster
                     clustTot(i) = 0.0
                     step_ = 3
