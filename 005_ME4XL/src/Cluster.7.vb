@@ -300,11 +300,13 @@ Partial Public Class Cluster
             myRange = mySheetDiscrimination.Range(myDiscriminationRange.Offset(-1, 0), myDiscriminationRange.Offset(-1, discriminatorsCount - 1))
             With myRange
                 .BorderAround(excel.XlLineStyle.xlContinuous, excel.XlBorderWeight.xlThin)
-                With .Borders(excel.XlBordersIndex.xlInsideVertical)
-                    .LineStyle = excel.XlLineStyle.xlContinuous
-                    .Weight = excel.XlBorderWeight.xlThin
-                    .ColorIndex = excel.XlColorIndex.xlColorIndexAutomatic
-                End With
+                If discriminatorsCount > 1 Then
+                    With .Borders(excel.XlBordersIndex.xlInsideVertical)
+                        .LineStyle = excel.XlLineStyle.xlContinuous
+                        .Weight = excel.XlBorderWeight.xlThin
+                        .ColorIndex = excel.XlColorIndex.xlColorIndexAutomatic
+                    End With
+                End If
             End With
 
             ' adding discriminator labels
