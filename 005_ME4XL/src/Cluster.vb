@@ -121,6 +121,7 @@ Partial Public Class Cluster
         frmClassChooser.ShowDialog()
         wbindex = frmClassChooser.lstWorkbooks.SelectedIndex
         WorkbookName = CStr(frmClassChooser.lstWorkbooks.SelectedItem)
+        frmClassChooser.Dispose()
 
         ' List indexes start at 0 and Excel's Workbooks collection starts at 1. The list was
         ' filled in collection order, so adding 1 maps back to the same workbook.
