@@ -14,6 +14,8 @@ Partial Public Class Connect
         ' disconnection continue past these calls and reach the cleanup below.
         tfl.Flush()
         tfl.Close()
+        Trace.Listeners.Remove(tfl)
+        tfl = Nothing
 
         ' On host shutdown the host raises OnBeginShutdown itself, so it is run here only for
         ' other removal modes.
