@@ -439,7 +439,7 @@ Partial Public Class Connect : Implements Extensibility.IDTExtensibility2
             ' Setting Saved to False makes Excel ask to save when the workbook is closed.
             ' Display alerts, screen updating and automatic calculation are switched back on
             ' here whether or not RunPositioning failed.
-            applicationObject.ActiveWorkbook.Saved = False
+            If applicationObject.ActiveWorkbook IsNot Nothing Then applicationObject.ActiveWorkbook.Saved = False
             applicationObject.DisplayAlerts = True
             applicationObject.ScreenUpdating = True
             applicationObject.Calculation = Excel.XlCalculation.xlCalculationAutomatic
