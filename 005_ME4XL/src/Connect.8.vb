@@ -149,7 +149,7 @@ Partial Public Class Connect
             If LC.run_search() Then
                 Trace.WriteLine("        ... search completed")
                 Trace.Flush()
-                Dim frm As frmLatentChooseResults = New frmLatentChooseResults
+                Using frm As frmLatentChooseResults = New frmLatentChooseResults
                 frm.brains = LC
                 frm.Init()
                 ' Only OK goes on. Any other result leaves no results workbook and only clears
@@ -256,6 +256,7 @@ Partial Public Class Connect
                     Next
                     applicationObject.DisplayAlerts = True
                 End If
+                End Using
             End If
             ' Also clears the status bar when the search or the dialog ends without results.
             applicationObject.StatusBar = ""
