@@ -97,7 +97,8 @@ Public Class DataIntegrity
                 Else
                     ' Bounds are inclusive: with MinValue 0 and MaxValue 1, both 0 and 1 are in
                     ' range, and 1.2 is out.
-                    If CDbl(strData) < MinValue Or CDbl(strData) > MaxValue Then
+                    Dim dblValue As Double = CDbl(Rng.Item(r, c).Value2)
+                    If dblValue < MinValue Or dblValue > MaxValue Then
                         Return True
                     Else
                         Return False
