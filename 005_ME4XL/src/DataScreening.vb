@@ -81,8 +81,8 @@ Public ColsDeleted As New List(Of Integer)
     Private _Variances() As Double
     Private _AbortProcessing As Boolean
 ''' <summary>
-''' Two rows per flagged pair. Row 0 is the earlier column and row 1 the later one, both counted by
-''' position among columns not in ColsDeleted.
+''' Two rows per flagged pair. Row 0 is the earlier column and row 1 the later one, both numbered as
+''' columns of _CurrData.
 ''' </summary>
 Private _BadCorrelation(,) As Integer
 #End Region
@@ -176,8 +176,8 @@ Private _BadCorrelation(,) As Integer
         Return av
     End Function
     ''' <summary>
-    ''' Fills only entries below the diagonal, X(later, earlier), indexed by position among columns
-    ''' not in ColsDeleted. CorrelationTest reads them in that orientation.
+    ''' Fills only entries below the diagonal, X(later, earlier), indexed by column of _CurrData and
+    ''' skipping columns in ColsDeleted. CorrelationTest reads them in that orientation.
     ''' </summary>
     Private Function GetCorrelations() As Double(,)
         Dim ncols As Integer, X As Double(,), col1 As Integer, col2 As Integer, _
@@ -203,10 +203,10 @@ Private _BadCorrelation(,) As Integer
                             Else
                                 ReDim Preserve _BadCorrelation(1, _BadCorrelation.GetLength(1))
                             End If
-                            _BadCorrelation(0, _BadCorrelation.GetUpperBound(1)) = xcol2
-                            _BadCorrelation(1, _BadCorrelation.GetUpperBound(1)) = xcol1
+                            _BadCorrelation(0, _BadCorrelation.GetUpperBound(1)) = CurrentColumnOf(col1)
+                            _BadCorrelation(1, _BadCorrelation.GetUpperBound(1)) = CurrentColumnOf(col2)
                         End If
-                        X(xcol1, xcol2) = r : xcol1 = xcol1 + 1
+                        X(CurrentColumnOf(col2), CurrentColumnOf(col1)) = r : xcol1 = xcol1 + 1
                     End If
                 Next col2
                 xcol2 = xcol2 + 1
@@ -232,6 +232,16 @@ Private _BadCorrelation(,) As Integer
         stddevY = Math.Sqrt(YVariance)
         r = covariance / (stddevX * stddevY)
         Return r
+    End Function
+
+    ' Maps a column of the data the deviations were taken from to its column in _CurrData.
+    Private Function CurrentColumnOf(ByVal col As Integer) As Integer
+        Dim k As Integer, removed As Integer = 0
+        If _CurrData.GetLength(1) = _X_Minus_XBar.GetLength(1) Then Return col
+        For k = 0 To ColsDeleted.Count - 1
+            If ColsDeleted(k) < col AndAlso bColsDeleted(k) Then removed += 1
+        Next k
+        Return col - removed
     End Function
 
     ''' <summary>
@@ -298,7 +308,7 @@ Private _BadCorrelation(,) As Integer
         bAdd = False
         ' Cluster segmentation gets no variance prompts. The deviations and variances above are
         ' still needed by the correlation test.
-        If model = enModel.ClusterSegmentation Then Exit Sub
+        If model = enModel.ClusterSegmentation Then fconfirm.Dispose() : Exit Sub
         For i = 0 To _Variances.Length - 1
             ' Uses <=, so a tolerance of 0 still catches constant columns.
             If _Variances(i) <= Me.varianceTolerance Then
@@ -346,9 +356,10 @@ Private _BadCorrelation(,) As Integer
                 ColsDeleted.Add(i)
             End If
         Next
+        fconfirm.Dispose()
 
-        ' Any listed column sends ScreenData on to the correlation test.
-        If ColsDeleted.Count > 0 Then
+        ' With nothing listed, or nothing chosen for deletion, ScreenData goes on to the correlation test.
+        If ColsDeleted.Count = 0 Then
             _AbortProcessing = False
         Else
             If bAdd Then
@@ -416,6 +427,7 @@ Private _BadCorrelation(,) As Integer
 
                 End Select
             End With
+            fDataScreenOpts.Dispose()
             Else
                 _AbortProcessing = False
             End If
@@ -479,6 +491,7 @@ Private _BadCorrelation(,) As Integer
                                 DeleteCollinearCol.DeleteColumnOptionCaption = "Current Correlation has value as " & correlations(iter3, iter2)
                                 DeleteCollinearCol.ShowDialog()
                                 Select1 = DeleteCollinearCol.SelectedColumnID
+                                DeleteCollinearCol.Dispose()
 
                                 WriteLine(String.Format("DSCORRT: {0}, {1} goes in, {2} doesn't come out", iter2, iter3, Select1))
                                 Flush()
@@ -621,6 +634,7 @@ Private _BadCorrelation(,) As Integer
                         Flush()
                         _AbortProcessing = False
                 End Select ' delete collinearity options
+                fDataScreenOpts.Dispose()
             End If ' bad correlations found
         Catch ex As Exception
             ' Errors are only logged. _AbortProcessing keeps its value, and ScreenData's loop ends
