@@ -137,7 +137,7 @@ Public Class EigenvalueDecomposition
                     dd = System.Math.Abs(d(m)) + System.Math.Abs(d(m + 1))
                     ' e(m) counts as negligible when adding it to dd leaves dd unchanged in double
                     ' precision.
-                    If (System.Math.Abs(e(m) + dd) = dd) Then Exit For
+                    If (System.Math.Abs(e(m)) + dd = dd) Then Exit For
                 Next m
                 If (m <> l) Then
                     iter = iter + 1
@@ -178,7 +178,7 @@ Public Class EigenvalueDecomposition
                     Next i
                     ' A zero rotation radius found early leaves i above the loop end, so the final
                     ' update is skipped and the search for a small e(m) repeats.
-                    If ((r = 0.0) And (i > 1)) Then Continue Do
+                    If ((r = 0.0) And (i >= l)) Then Continue Do
                     d(l) = d(l) - p
                     e(l) = g
                     e(m) = 0.0
@@ -197,17 +197,16 @@ Public Class EigenvalueDecomposition
     End Function
 
     ''' <summary>
-    ''' min and max start at 0, so MinEigenvalue is never above 0 and MaxEigenvalue never below 0.
-    ''' The scan covers every element of V.
+    ''' min and max start at the first eigenvalue.
+    ''' The scan covers every element of d.
     ''' </summary>
     Private Sub GetMinMaxEigenValue()
         Dim i, j As Integer
         Dim max, min As Double
-        For i = 0 To V.GetUpperBound(0)
-            For j = 0 To V.GetUpperBound(1)
-                If (V(i, j) < min) Then min = V(i, j)
-                If (V(i, j) > max) Then max = V(i, j)
-            Next
+        max = d(0) : min = d(0)
+        For i = 0 To d.GetUpperBound(0)
+            If (d(i) < min) Then min = d(i)
+            If (d(i) > max) Then max = d(i)
         Next
         MinEigenvalue = min
         MaxEigenvalue = max
