@@ -10,6 +10,7 @@ Public Class Factor
         fnum = FreeFile()
         FileClose(fnum)
         FileOpen(fnum, theFactFile, OpenMode.Input, OpenAccess.Read)
+        Try
 
         pos = 0 : j = 0
         Do While Not EOF(fnum)
@@ -34,7 +35,9 @@ Public Class Factor
             End If
             pos = pos + 1
         Loop
+        Finally
         FileClose(fnum)
+        End Try
 
     End Sub
 
@@ -46,6 +49,7 @@ Public Class Factor
         fnum = FreeFile()
         FileClose(fnum)
         FileOpen(fnum, theFactFile, OpenMode.Input, OpenAccess.Read)
+        Try
 
         pos = 0 : j = 0
 
@@ -68,7 +72,9 @@ Public Class Factor
             j = j + 1
             pos = pos + 1
         Loop
+        Finally
         FileClose(fnum)
+        End Try
 
     End Sub
 
