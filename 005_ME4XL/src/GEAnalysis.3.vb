@@ -299,8 +299,8 @@ Partial Public Class GEAnalysis
                         NewWorksheetName = "GE Matrix"
                         chrt.Name = NewWorksheetName
                     Else
-                        NewWorksheetName = "GE Matrix " & K & " (" & rngHorizWeight.Item(1, K).Value & ")"
-                        chrt.Name = GetValidWorkSheetName(NewWorksheetName)
+                        NewWorksheetName = GetValidWorkSheetName("GE Matrix " & K & " (" & rngHorizWeight.Item(1, K).Value & ")")
+                        chrt.Name = NewWorksheetName
                     End If
 
                     ' Excel limits sheet names to 31 characters, so the lookup uses the truncated
