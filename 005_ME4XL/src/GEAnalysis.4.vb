@@ -111,6 +111,7 @@ Partial Public Class GEAnalysis
 
         xlApp.ScreenUpdating = False
         Try
+        Try
             wb = xlApp.Workbooks.Add
         Catch ex4 As Exception
             Trace.WriteLine("    Failed adding workbook " & Now.ToString("H:mm:ss:ffff"))
@@ -166,7 +167,9 @@ Partial Public Class GEAnalysis
         ' Runs after the three Format steps and after the hidden sheet exists, since the ranges
         ' are written onto that sheet.
         WriteCellRanges(wks_Hidden, cellRng)
+        Finally
         xlApp.ScreenUpdating = True
+        End Try
 
     End Sub
 
