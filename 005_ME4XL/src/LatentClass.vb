@@ -264,7 +264,10 @@ Public Class LatentClass
         If GetRange() Then
             SetAttributes()
             GetAttributes()
-            Me.WriteDB2File(tfn + ".db2")
+            If Not Me.WriteDB2File(tfn + ".db2") Then
+                MessageBox.Show("The data could not be written for the latent class model. Please check your data and try again.", "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return False
+            End If
 
             Dim fm As New frmLatentClass
 
@@ -546,6 +549,7 @@ Public Class LatentClass
 
         System.IO.File.Delete(diagFile)
         System.IO.File.Delete(diaFN)
+        System.IO.File.Delete(fOutput)
     End Sub
 
     Public Sub CreateDiscData(ByRef theDiagFile As String, ByVal cls As Integer)
@@ -716,8 +720,8 @@ Public Class LatentClass
             __clusterSizes(maxIndex) += 1
             __clusterMembership(i) = maxIndex
         Next
-        ' The extra last element holds the total row count. The averaging loops divide the overall
-        ' row by this value, which turns its sums into overall means.
+        ' The extra last element holds the total row count. FillSolutionAveragesDisc divides the
+        ' overall row by this value, which turns its sums into overall means.
         __clusterSizes(_skipList(cls + 1) - _skipList(cls)) = _rowCount
     End Sub
 
@@ -727,9 +731,12 @@ Public Class LatentClass
         Dim numSegs As Integer
         Dim row, col As Integer
         Dim value As Double
+        Dim cell As Object
+        Dim counts(,) As Integer
         ReDim __variance(_attrCount)
         numSegs = _skipList(cls + 1) - _skipList(cls)
         ReDim __clusterAvgs(_skipList(cls + 1) - _skipList(cls), _attrCount)
+        ReDim counts(numSegs, _attrCount)
         ReDim sumSqr(_attrCount)
         Array.Clear(sumSqr, 0, sumSqr.Length)
 
@@ -738,7 +745,11 @@ Public Class LatentClass
                 If dType(col) = DataType.Real Or dType(col) = DataType.Location Then
                     ' The data start at row 2 and column 2 of the range, skipping the header row
                     ' and the ID column.
-                    value = _dataRng.Cells(row + 2, col + 2).value
+                    cell = _dataRng.Cells(row + 2, col + 2).value
+                    If cell Is Nothing Then Continue For
+                    value = cell
+                    counts(__clusterMembership(row), col) += 1
+                    counts(numSegs, col) += 1
                     __clusterAvgs(__clusterMembership(row), col) += value
                     ' use extra row for overall numbers
                     __clusterAvgs(numSegs, col) = __clusterAvgs(numSegs, col) + value
@@ -754,20 +765,20 @@ Public Class LatentClass
                 ' 2, 3 this is (14 - 36/3) / 2 = 1. Math.Abs removes a tiny negative left by
                 ' rounding. It must be computed before the loop below turns the overall sums into
                 ' means.
-                __variance(col) = Math.Abs((sumSqr(col) - (__clusterAvgs(numSegs, col) * __clusterAvgs(numSegs, col)) / _rowCount) / (_rowCount - 1))
+                __variance(col) = Math.Abs((sumSqr(col) - (__clusterAvgs(numSegs, col) * __clusterAvgs(numSegs, col)) / counts(numSegs, col)) / (counts(numSegs, col) - 1))
             ElseIf dType(col) = DataType.Discrete Then
             End If
         Next col
 
         Dim i As Integer
         ' i runs through numSegs inclusive, so the overall row is divided by
-        ' __clusterSizes(numSegs), which is _rowCount.
+        ' counts(numSegs, col), the number of non-blank cells in the column.
         For i = 0 To numSegs
             For col = 0 To _attrCount
                 If dType(col) = DataType.Real Or dType(col) = DataType.Location Then
                     ' Calc avgs
-                    If __clusterSizes(i) > 0 Then
-                        __clusterAvgs(i, col) = __clusterAvgs(i, col) / __clusterSizes(i)
+                    If counts(i, col) > 0 Then
+                        __clusterAvgs(i, col) = __clusterAvgs(i, col) / counts(i, col)
                     Else
                         __clusterAvgs(i, col) = 0.0
                     End If
@@ -1019,18 +1030,19 @@ Public Class LatentClass
                     ' rows, skipping the others. For the types Real, Discrete, Real the values go
                     ' to rows line + 1 and line + 2.
                     wks.Cells(line - offset + j + 1, 3 + index).Value = __clusterAvgs(i, j)
-                    ' Means are flagged when they lie outside the overall mean ± z·sd/√_attrCount.
+                    ' Means are flagged when they lie outside the overall mean ± z·sd/√n, n being
+                    ' the cluster size.
                     ' Here z is 1.96 (bold) or 2.576 (bold italic), the two-sided 95% and 99%
                     ' normal quantiles. Red (ColorIndex 3) marks a mean below the overall mean and
                     ' green (10) a mean above it.
-                    If __clusterAvgs(i, j) < __clusterAvgs(nc, j) - 1.96 * Math.Sqrt(__variance(j)) / Math.Sqrt(_attrCount) Then
-                        If __clusterAvgs(i, j) < __clusterAvgs(nc, j) - 2.576 * Math.Sqrt(__variance(j)) / Math.Sqrt(_attrCount) Then
+                    If __clusterAvgs(i, j) < __clusterAvgs(nc, j) - 1.96 * Math.Sqrt(__variance(j)) / Math.Sqrt(__clusterSizes(i)) Then
+                        If __clusterAvgs(i, j) < __clusterAvgs(nc, j) - 2.576 * Math.Sqrt(__variance(j)) / Math.Sqrt(__clusterSizes(i)) Then
                             wks.Cells(line - offset + j + 1, 3 + index).Font.FontStyle = "Italic"
                         End If
                         wks.Cells(line - offset + j + 1, 3 + index).Font.Bold = True
                         wks.Cells(line - offset + j + 1, 3 + index).Font.ColorIndex = 3
-                    ElseIf __clusterAvgs(i, j) > __clusterAvgs(nc, j) + 1.96 * Math.Sqrt(__variance(j)) / Math.Sqrt(_attrCount) Then
-                        If __clusterAvgs(i, j) > __clusterAvgs(nc, j) + 2.576 * Math.Sqrt(__variance(j)) / Math.Sqrt(_attrCount) Then
+                    ElseIf __clusterAvgs(i, j) > __clusterAvgs(nc, j) + 1.96 * Math.Sqrt(__variance(j)) / Math.Sqrt(__clusterSizes(i)) Then
+                        If __clusterAvgs(i, j) > __clusterAvgs(nc, j) + 2.576 * Math.Sqrt(__variance(j)) / Math.Sqrt(__clusterSizes(i)) Then
                             wks.Cells(line - offset + j + 1, 3 + index).Font.FontStyle = "Italic"
                         End If
                         wks.Cells(line - offset + j + 1, 3 + index).Font.Bold = True
@@ -1078,6 +1090,7 @@ Public Class LatentClass
                     For r As Integer = 0 To _rowCount - 1
                         ' The lookup uses the string form, matching how dictionary entries were
                         ' stored.
+                        If _dataRng.Cells(r + 2, i + 2).Value Is Nothing Then Continue For
                         conc = _dataRng.Cells(r + 2, i + 2).Value.ToString
                         k = dictionary(i).IndexOf(conc)
                         If k >= 0 Then
@@ -1521,12 +1534,13 @@ Public Class LatentClass
         ReDim dictionary(_attrCount)
 
         Dim dummy As IList = New List(Of String)
+        Dim ofile As System.IO.StreamWriter = Nothing
 
         Try
             If System.IO.File.Exists(fn) Then System.IO.File.Delete(fn)
 
             If Not System.IO.File.Exists(fn) Then
-                Dim ofile As System.IO.StreamWriter = System.IO.File.CreateText(fn)
+                ofile = System.IO.File.CreateText(fn)
                 Array.Clear(tmpConv, 0, _attrCount)
 
                 Array.Clear(flagMissing, 0, _attrCount)
@@ -1580,8 +1594,8 @@ Public Class LatentClass
                                 dictionary(col) = New List(Of String)
                                 dictionary(col).Add(tmpDisVal)
                                 For r As Long = 0 To row
-                                    tmpConVal = _dataRng.Cells(_dRowIdx + r + 1, _dColIdx + col + 1).Value.ToString
-                                    If Not dictionary(col).Contains(tmpConVal) Then dictionary(col).Add(tmpConVal)
+                                    tmpConVal = _dataRng.Cells(_dRowIdx + r + 1, _dColIdx + col + 1).Value
+                                    If tmpConVal IsNot Nothing AndAlso Not dictionary(col).Contains(tmpConVal.ToString) Then dictionary(col).Add(tmpConVal.ToString)
                                 Next
                             End If
                             If Not dictionary(col).Contains(tmpDisVal) Then
@@ -1598,7 +1612,8 @@ Public Class LatentClass
                 rslt = True
             End If
         Catch e As Exception
-
+            Trace.WriteLine(e.Message)
+            If ofile IsNot Nothing Then ofile.Close()
         End Try
         ' Assign data type to every variable here
         For col = 0 To _attrCount - 1
