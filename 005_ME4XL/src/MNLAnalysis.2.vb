@@ -53,7 +53,10 @@ Partial Public Class MNLAnalysis
             ' connect to active workbook, EXL.ActiveWorkBook is the same object.
             wbOrig = xlApp.ActiveWorkbook
 
-            If Not Utils.ValidWB(wbOrig) Then Exit Sub
+            If Not Utils.ValidWB(wbOrig) Then
+                xlApp.DisplayAlerts = bDisplayAlerts
+                Exit Sub
+            End If
 
             Dim myFrmMNLAnalysis As frmMNLAnalysis = New frmMNLAnalysis()
 
@@ -111,6 +114,7 @@ Partial Public Class MNLAnalysis
                 ' alternatives or several cases per respondent.
                 If myFrmMNLAnalysis.numLatentSegMax.Value > 1 And Not myFrmMNLAnalysis.chk_MoreAlternatives.Checked And Not (myFrmMNLAnalysis.chk_MoreCases.Checked) Then
                     MessageBox.Show("The latent class choice model is not identified for the parameters you have provided (binary logit and cross-sectional data).")
+                    xlApp.DisplayAlerts = bDisplayAlerts
                     Exit Sub
                 End If
 
@@ -313,6 +317,8 @@ Partial Public Class MNLAnalysis
                 ' need at least 6 cases per respondent.
                 If myFrmMNLAnalysis.numLatentSegMax.Value > 1 And _iCases > 1 And _iAlternatives = 1 And _iCases <= (2 * lSegments - 1) Then
                     MessageBox.Show("This binary logit latent class model you specify is not identified.  The number of cases per respondent is insufficient for the maximum number of segments specified.  Reduce the maximum number of segments and try again.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                    xlApp.DisplayAlerts = bDisplayAlerts
+                    Exit Sub
                 End If
                 ' And binds tighter than Or, so this reads: segments > 1 and either (binary with
                 ' enough cases) or (more than one respondent with 3 or more alternatives).
@@ -401,6 +407,7 @@ Partial Public Class MNLAnalysis
                 ' read the response data
                 Dim daTest(arlChoiceArray.Count - 1, sData.GetUpperBound(0) - Obs) As Double
                 ' loop column, Write it into temp dataset
+                Try
                 For iRowNo = 0 To arlChoiceArray.Count - 1
                     sData = arlChoiceArray.Item(iRowNo)
                     ' Starting at Obs drops the ID, case and alternative columns; each value is
@@ -415,6 +422,11 @@ Partial Public Class MNLAnalysis
                     Next
                     objTextDS.WriteLine()
                 Next
+                Catch
+                    objTextDS.Close()
+                    File.Delete(sTmpDatFile)
+                    Throw
+                End Try
 
                 Trace.WriteLine("   Demo?  " & bDemo)
                 Trace.Flush()
@@ -596,7 +608,7 @@ Partial Public Class MNLAnalysis
 
                     ' finding the mean part worths
                     For iColNo = 0 To _iVariables - 1
-                        For iRowNo = 0 To _iAlternatives - 1
+                        For iRowNo = 0 To If(myFrmMNLAnalysis.chk_MoreAlternatives.Checked, _iAlternatives - 1, 1)
                             ' An alternative that was never chosen has a count of 0, so its means
                             ' become NaN (0 / 0 in Double division).
                             daSegCatUtilMean(iRowNo, iColNo) /= iNoOfAlternatives(iRowNo)
