@@ -286,6 +286,17 @@ Partial Public Class MNLAnalysis
                 arRanges.Add(AddDummyOption(IIf(iChoice = 0, 1, 0), _iVariables, rng.Columns.Count - 1, sCaseKeep))
             End If
         Next
+        If _bAlternativesAvailable And _iAlternatives > 1 And bCopy = False And iChoicecheck = 0 Then
+            For iPos = j - _iAlternatives To _iAlternatives Step -_iAlternatives
+                sFulldata = arRanges.Item(iPos - 1)
+                If _bRespondentsAvailable Then
+                    arRanges.Insert(iPos, AddDummyOption(0, _iVariables, rng.Columns.Count - 1, sFulldata.GetValue(1)))
+                Else
+                    arRanges.Insert(iPos, AddDummyOption(0, _iVariables, rng.Columns.Count - 1, sFulldata.GetValue(0)))
+                End If
+            Next
+            bCopy = True
+        End If
         ' Dummies are otherwise added only when the next observation begins, so the last
         ' observation is closed here: 1 if it had no choice, else 0.
         If _bAlternativesAvailable And bCopy Then
