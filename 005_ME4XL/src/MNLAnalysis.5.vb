@@ -280,13 +280,13 @@ Partial Public Class MNLAnalysis
 						_iAlternatives = IIf(frmIATmpl.SelAlternative.AlternativeList.Count = 0, 1, frmIATmpl.SelAlternative.AlternativeList.Count)
 
                         ' With a workbook open, the real sheet row count is used. Otherwise the
-                        ' limit comes from the version prefix: "12" maps to 1000000, and anything
+                        ' limit comes from the version number: "12" or later maps to 1000000, and anything
                         ' else maps to 65500. Both stay just under the sheet maxima.
                         If Not IsNothing(xlApp.ActiveWorkbook) Then
                             p = xlApp.Rows.Count
                         Else
-                            Select Case xlApp.Version.Substring(0, 2)
-                                Case "12"
+                            Select Case Val(xlApp.Version)
+                                Case Is >= 12
                                     p = 1000000
                                 Case Else
                                     p = 65500
@@ -312,8 +312,8 @@ Partial Public Class MNLAnalysis
                         If Not IsNothing(xlApp.ActiveWorkbook) Then
                             p = xlApp.Rows.Count
                         Else
-                            Select Case xlApp.Version.Substring(0, 2)
-                                Case "12"
+                            Select Case Val(xlApp.Version)
+                                Case Is >= 12
                                     p = 1000000
                                 Case Else
                                     p = 65500
@@ -351,11 +351,13 @@ Partial Public Class MNLAnalysis
         Trace.Flush()
         xlApp.ScreenUpdating = False
         Try
+        Try
             _wbTmpl = xlApp.Workbooks.Add
         Catch ex As Exception
             Trace.WriteLine("    Failed adding workbook " & Now.ToString("H:mm:ss:ffff"))
             Trace.WriteLine(ex.ToString)
             Trace.Flush()
+            Throw
         End Try
 
         Trace.WriteLine("    Added workbook " & Now.ToString("H:mm:ss:ffff"))
@@ -399,7 +401,9 @@ Partial Public Class MNLAnalysis
         FormatTemplate()
         WriteCellRanges(_wksMNLHidden, MNLPref)
 
-        xlApp.ScreenUpdating = True
+        Finally
+            xlApp.ScreenUpdating = True
+        End Try
 
     End Sub
 
