@@ -112,10 +112,10 @@ Public Class MissingValues
                     ctr = 1
                 End If
 
-                ' ctr adds the header row assumed for these label settings. With 11 range rows,
-                ' one header and all 10 data rows incomplete, 10 + 1 = 11, and imputation stops
-                ' because no complete row is left.
-                If _MissingRowList.Count + ctr = rngData.Rows.Count Then
+                ' The gap list is compared with the data rows actually read. With one header and
+                ' all 10 data rows incomplete, 10 = 10, and imputation stops because no complete
+                ' row is left.
+                If _MissingRowList.Count = _ActualData.GetLength(0) Then
                     MessageBox.Show("Every row contains a non-numeric or missing value.  Possibly a blank column was selected.  Please ensure that some rows contain complete data.", _
                                     "Data Screening Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
@@ -335,8 +335,8 @@ Public Class MissingValues
                 ColStart = 0
                 ColOffset = 0
 
-                ' Label presence is inferred from the text of the first cell's address. A header
-                ' row is assumed unless the address is A1, or ends in 1 without starting with A.
+                ' Label presence is inferred from the first cell's address. A header row is assumed
+                ' unless the first cell is in row 1.
                 If firstCellAddress = "A1" Then
                     bRowAvailable = False
                     RowStart = 0
@@ -347,7 +347,7 @@ Public Class MissingValues
                     RowStart = 1
                     RowOffset = 1
 
-                ElseIf firstCellAddress.EndsWith("1") And Not firstCellAddress.StartsWith("A") Then
+                ElseIf firstCell.Row = 1 Then
                     bRowAvailable = False
                     RowStart = 0
                     RowOffset = 0
@@ -583,7 +583,7 @@ Public Class MissingValues
         If IsNothing(DeletedRows) Then
             SelTask.Label1.Text = "The data selected is incomplete (" & _MissingRowList.Count & " rows affected).  Please choose an option to automatically fix this, or Cancel to return to the data."
         Else
-            SelTask.Label1.Text = "The data selected is incomplete (" & _MissingRowList.Count - DeletedRows.GetUpperBound(0) & " rows affected).  Please choose an option to automatically fix this, or Cancel to return to the data."
+            SelTask.Label1.Text = "The data selected is incomplete (" & _MissingRowList.Count & " rows affected).  Please choose an option to automatically fix this, or Cancel to return to the data."
         End If
 
         SelTask.MissingRowList = _MissingRowList
