@@ -120,9 +120,9 @@ Public Class MultipleRegression
                 If Not ActDataInBool(y, x) Then
                     RowIncr = RowIncr + 1
                     If Not MissingRowList.ContainsKey(y) Then
-                        MissingRowList.Add(y, RowIncr)
+                        MissingRowList.Add(y, 1)
                     Else
-                        MissingRowList.Item(y) = RowIncr
+                        MissingRowList.Item(y) = CInt(MissingRowList.Item(y)) + 1
                     End If
                 End If
             Next
@@ -359,10 +359,9 @@ Public Class MultipleRegression
 
         For MissingRowCount = 0 To MissingData.GetUpperBound(0)
             Dim dResult As Double
-            ' Only a cell holding exactly 0 counts as a gap; the k-th such row is paired with
-            ' EmptyRowList(k), so these zeros must line up with the rows ActDataInBool marks
-            ' missing.
-            If MissingData(MissingRowCount, ImputeColumnIndex) = 0 Then
+            ' Only a cell that ActDataInBool marks missing counts as a gap; the k-th such row is
+            ' paired with EmptyRowList(k).
+            If Not ActDataInBool(CInt(MissingRowList.GetKeyList()(MissingRowCount)), ImputeColumnIndex) Then
                 TempRow = 1
                 For TempCol = 0 To MissingData.GetUpperBound(1)
                     If TempCol <> ImputeColumnIndex Then
