@@ -79,6 +79,7 @@ Public Class Optimizer
                 ' A target value that is not Decimal, Double or Single is replaced by this fixed
                 ' number instead of its contents.
                 fo = 7.9228162514264338E+28
+                If TargetCell.Type = ME4XL.TargetCellType.Maximize Then fo = -fo
             End If
 
             ' If is maximization of target cell, invert sign
