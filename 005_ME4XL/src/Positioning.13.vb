@@ -42,6 +42,7 @@ Partial Public Class Positioning
                 inputLines.Add(dStr)
             Loop
         End Using
+        dataStream.Close()
 
         Using dReader As IO.StreamReader = New IO.StreamReader(theDiagFile)
             Do While dReader.Peek() >= 0
