@@ -235,7 +235,7 @@ Public Class PricingAnalysis
         End If
 
         bReadOnly = blankWorkbook.ReadOnly
-        frmSettings.DisableSavingChoice = bReadOnly
+        MyApp.DisableSavingChoice = bReadOnly
 
         Try
             Trace.WriteLine("    find hidden worksheet in original workbook " & Now.ToString("H:mm:ss:ffff"))
@@ -351,12 +351,14 @@ Public Class PricingAnalysis
 
             CurrCellRange.sLikelihoods = CStr(vLikelihoodSelection.AddressLocal(1, 1, Excel.XlReferenceStyle.xlA1, True, Nothing))
             ' The text up to the closing bracket (the workbook name) is dropped, and the bracket
-            ' becomes a quote. The saved address then names only the sheet and cells, and it is
-            ' offered as the InputBox default on the next run.
+            ' becomes a quote. The saved address is then rebuilt from the quoted sheet name and the
+            ' cells, and it is offered as the InputBox default on the next run.
             CurrCellRange.sLikelihoods = CurrCellRange.sLikelihoods.Substring(CurrCellRange.sLikelihoods.IndexOf("]")).Replace("]", "'")
+            CurrCellRange.sLikelihoods = "'" & CStr(vLikelihoodSelection.Worksheet.Name).Replace("'", "''") & "'!" & CStr(vLikelihoodSelection.Address)
 
             CurrCellRange.sResponses = vRespondentsSelection.AddressLocal(1, 1, Excel.XlReferenceStyle.xlA1, True, Nothing)
             CurrCellRange.sResponses = CurrCellRange.sResponses.Substring(CurrCellRange.sResponses.IndexOf("]")).Replace("]", "'")
+            CurrCellRange.sResponses = "'" & CStr(vRespondentsSelection.Worksheet.Name).Replace("'", "''") & "'!" & CStr(vRespondentsSelection.Address)
             CurrCellRange.bRespondentIDs = MyApp.chkRespondentIDs.Checked
 
             WriteCellRanges(hiddenWorksheet, CurrCellRange)
