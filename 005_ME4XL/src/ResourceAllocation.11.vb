@@ -178,7 +178,7 @@ Partial Public Class ResourceAllocation
         t = ModExponent(x, params(0), values(1, 0), params(1))
         b0 = values(refPnt, 0) - t + values(1, 0)
 
-        For i = 1 To values.GetUpperBound(0) - 1
+        For i = 1 To values.GetUpperBound(0)
             x = values(i, 1)
             t = ModExponent(x, params(0), b0, params(1))
             If i = values.GetUpperBound(0) Then
