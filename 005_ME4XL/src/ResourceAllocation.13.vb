@@ -104,7 +104,7 @@ Partial Public Class ResourceAllocation
 
                 'Efforts and Shadow Prices
                 wks.Cells(row, 2 + i).Value = rngBase.Cells(1, i).Value
-                wks.Cells(row + 1, 2 + i).Value = rngRec.Cells(2, i).Value
+                wks.Cells(row + 1, 2 + i).Value = tmpSegs(i)
                 wks.Cells(row + 1, 2 + i).NumberFormat = "#,##0.0"
 
                 'Debug
@@ -132,7 +132,7 @@ Partial Public Class ResourceAllocation
                 ' A minimum counts as binding when the recommended effort is within 0.01 above it.
                 ' Efforts of 0.001 or less in absolute value are skipped. Only binding constraints
                 ' are re-optimized; every other segment shows n/a.
-                If frmCons(i) And (Abs(rngRec.Cells(2, i).Value) > 0.001) And (rngRec.Cells(2, i).Value < (frmCons.GetMin(i) + 0.01)) Then
+                If frmCons(i) And (Abs(tmpSegs(i)) > 0.001) And (tmpSegs(i) < (frmCons.GetMin(i) + 0.01)) Then
                     Diagnostics.Trace.WriteLine("                  MIN: Restore original recs")
                     Diagnostics.Trace.Flush()
 
@@ -188,7 +188,7 @@ Partial Public Class ResourceAllocation
                         End If
                     Next
 
-                ElseIf frmCons.IsMax(i) And rngRec.Cells(2, i).Value > (frmCons.GetMax(i) - 0.01) Then
+                ElseIf frmCons.IsMax(i) And tmpSegs(i) > (frmCons.GetMax(i) - 0.01) Then
                     Diagnostics.Trace.WriteLine("                  MAX: Restore original recs")
                     Diagnostics.Trace.Flush()
 
@@ -242,7 +242,7 @@ Partial Public Class ResourceAllocation
 
             tmpTot = 0
             For i = 1 To _iSegments
-                tmpTot = tmpTot + rngRec.Cells(2, i).Value
+                tmpTot = tmpTot + tmpSegs(i)
             Next
 
             shadowPriceMin = 0
