@@ -97,7 +97,7 @@ Partial Public Class ResourceAllocation
         rowNum = GetRow(rngIn) + 1
         stCol = GetCol(rngIn)
         endCol = stCol + rngIn.Columns.Count() - 1
-        outVal = "=SUM('" & rngIn.Worksheet.Name & "'!R" & rowNum & "C" & stCol & ":R" & rowNum & "C" & endCol & ")"
+        outVal = "=SUM('" & CStr(rngIn.Worksheet.Name).Replace("'", "''") & "'!R" & rowNum & "C" & stCol & ":R" & rowNum & "C" & endCol & ")"
         hc.Formula = outVal
         Return hc
     End Function
