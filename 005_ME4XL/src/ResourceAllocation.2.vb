@@ -221,8 +221,9 @@ Partial Public Class ResourceAllocation
 
         Trace.WriteLine("    About to add workbook " & Now.ToString("H:mm:ss:ffff"))
         Trace.Flush()
-        ' Turned off while sheets and tables are written, and turned back on after the final move.
+        ' Turned off while sheets and tables are written, and turned back on when creation ends.
         xlApp.ScreenUpdating = False
+        Try
 
         Try
             _wbTmpl = xlApp.Workbooks.Add()
@@ -230,6 +231,7 @@ Partial Public Class ResourceAllocation
             Trace.WriteLine("    Failed adding workbook " & Now.ToString("H:mm:ss:ffff"))
             Trace.WriteLine(ex.ToString)
             Trace.Flush()
+            Throw
         End Try
         Trace.WriteLine("    Added workbook " & Now.ToString("H:mm:ss:ffff"))
         Trace.Flush()
@@ -273,7 +275,9 @@ Partial Public Class ResourceAllocation
         ' Worksheets.Add with no arguments inserts the hidden sheet before the active sheet, so it
         ' becomes the first sheet. This move puts Scenario back in the first position.
         _wksRATmpl.Move(_wbTmpl.Sheets.Item(1))
-        xlApp.ScreenUpdating = True
+        Finally
+            xlApp.ScreenUpdating = True
+        End Try
 
     End Sub
 
