@@ -21,6 +21,7 @@ Partial Public Class ResourceAllocation
         Dim HelpTopicID As Integer = 8000
 
         Dim frmCal As New frmRACalibrate
+        Try
         Dim info As New InstallInfo
 
         Dim wb As Workbook = applicationObject.ActiveWorkbook
@@ -61,6 +62,7 @@ Partial Public Class ResourceAllocation
 
         Dim workCellRange As String
 
+SelectRanges:
         'get Calibration range
         workCellRange = GetDefaultCalibration(wb)
         Trace.WriteLine("        Calibration range at " & workCellRange)
@@ -117,6 +119,7 @@ Partial Public Class ResourceAllocation
             Trace.Flush()
             If MessageBox.Show("Please select same number of segments.", "Scenario selection error.", _
                                MessageBoxButtons.RetryCancel, MessageBoxIcon.Error) = DialogResult.Cancel Then Exit Sub
+            GoTo SelectRanges
         End If
 
         Dim nm As New Amebsa
@@ -260,7 +263,7 @@ Partial Public Class ResourceAllocation
                 Else
                     CalData(j, 0) = TextToDouble(outcome)
                 End If
-                If j = 1 Or CalData(j, 1) > maxOut Then
+                If j = 1 Or CalData(j, 0) > maxOut Then
                     maxOut = CalData(j, 0)
                 End If
             Next j
@@ -442,6 +445,9 @@ Partial Public Class ResourceAllocation
                 End If
             End If
         Next
+        Finally
+            frmCal.Dispose()
+        End Try
 
     End Sub
 
