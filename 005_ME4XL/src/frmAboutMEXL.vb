@@ -353,7 +353,11 @@ Public Class frmAboutMEXL
         Dim target As String = CType(e.Link.LinkData, String)
 
         ' Open the URL in a browser.
-        Process.Start(target)
+        Try
+            Process.Start(target)
+        Catch ex As Exception
+
+        End Try
     End Sub
 
     Private Sub btnBuyNow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBuyNow.Click
