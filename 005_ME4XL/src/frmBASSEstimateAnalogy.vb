@@ -127,7 +127,7 @@ Public Class frmBASSEstimateAnalogy
 
         Dim inStream As New StreamReader(strImportFile)
 
-
+        Try
         If Not IsNothing(inStream) Then
 
             Do
@@ -149,6 +149,9 @@ Public Class frmBASSEstimateAnalogy
             inStream = Nothing
 
         End If
+        Finally
+            If inStream IsNot Nothing Then inStream.Close()
+        End Try
     End Sub
 
     Private Sub ImportLine(ByVal LineText As String)
