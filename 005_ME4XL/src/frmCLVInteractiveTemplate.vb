@@ -27,6 +27,8 @@ Public Class frmCLVInteractiveTemplate
         ' Check if this phrase is already in list
         If lst_Segments.FindStringExact(txt_Segment.Text.Trim) = ListBox.NoMatches Then
             lst_Segments.Items.Add(txt_Segment.Text.Trim)
+            ' The selected item may no longer be last, so refresh the up/down/delete buttons.
+            lst_Alternatives_SelectedIndexChanged(Nothing, Nothing)
             txt_Segment.Text = String.Empty
             txt_Segment.Focus()
             ' Re-evaluates OK, which needs at least one segment.
