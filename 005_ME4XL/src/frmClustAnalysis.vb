@@ -42,6 +42,7 @@ Partial Public Class frmClustAnalysis
             checkIDPresent.Checked = False
         End If
 
+        MyBase.OnLoad(e)
     End Sub
 
     Private Sub numClusters_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles numClusters.Validating
