@@ -71,6 +71,7 @@ Public Class frmDataScreeningDeletePrompt
         ' The "Deleting_Variance" topic key set in the designer is looked up in this help file in
         ' the install folder.
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
     End Sub
 
 End Class
