@@ -103,7 +103,7 @@ Public Class frmDataScreeningSelectTask
 		Me.UpdateRowsAffected()
 	End Sub
 
-	Private Sub NumDelThreshold_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumDelThreshold.ValueChanged
+	Private Sub NumDelThreshold_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumDelThreshold.ValueChanged, NumDelThreshold.EnabledChanged
 		Me.UpdateRowsAffected()
 	End Sub
 
