@@ -13,6 +13,7 @@ Public Class frmFactor
         Dim ln As String
         FileClose(fnum)
         FileOpen(fnum, theFactFile, OpenMode.Input, OpenAccess.Read)
+        Try
         Dim line As Integer = 0
         Do While Not EOF(fnum)
             ln = LineInput(fnum)
@@ -55,13 +56,16 @@ Public Class frmFactor
             line += 1
         Loop
 
+        Finally
         Call FileClose(fnum)
+        End Try
 
     End Sub
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         Dim ii As New InstallInfo()
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) + "MExl.chm"
+        MyBase.OnLoad(e)
     End Sub
 
     Private Sub lstFactors_SelectedIndexChanged1(ByVal sender As System.Object, _
