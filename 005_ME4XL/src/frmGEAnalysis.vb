@@ -18,5 +18,6 @@ Public Class frmGEAnalysis
         Dim oInstall As InstallInfo = New InstallInfo
         ' The help file is resolved from the install path at load time.
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) + "MExl.chm"
+        MyBase.OnLoad(e)
     End Sub
 End Class
