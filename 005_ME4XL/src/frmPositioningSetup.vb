@@ -18,6 +18,7 @@ Public Class frmPositioningSetup
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
 
         Dim obTempPath As New System.Drawing.Drawing2D.GraphicsPath
+        obTempPath.Dispose()
 
     End Sub
 
