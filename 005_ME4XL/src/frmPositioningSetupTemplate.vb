@@ -5,6 +5,7 @@ Public Class frmPositioningSetupTemplate
     ''' Must be set before any validation runs, since validRows reads it.
     ''' </summary>
     Public xlApp
+    Private lastMaxRows As Integer
     Private Sub NumericUpDown1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles numResponses.ValueChanged
 
     End Sub
@@ -73,14 +74,15 @@ Public Class frmPositioningSetupTemplate
         ' row count.
         If (IsNothing(xlApp.ActiveWorkbook)) Then
             Dim version As String = xlApp.Version
-            If (version.Substring(0, 2) = "12") Then
+            If (Val(version) >= 12) Then
                 maxRows = 1000000
             Else
-                maxRows = 65565
+                maxRows = 65536
             End If
         Else
             maxRows = xlApp.Rows.Count
         End If
+        lastMaxRows = maxRows
         If (userRows > maxRows) Then
             Return False
         End If
@@ -100,7 +102,7 @@ Public Class frmPositioningSetupTemplate
             If (Not validRows()) Then
                 numResponses.Value = 2
             End If
-            Me.ErrorProvider1.SetError(numResponses, "More than " & xlApp.Rows.Count & " rows in brands and respondents, exceeding limits.")
+            Me.ErrorProvider1.SetError(numResponses, "More than " & lastMaxRows & " rows in brands and respondents, exceeding limits.")
         End If
         ' Separate cap: individual matrices allow at most 30 respondents, even when the rows fit.
         If (numResponses.Enabled And cbIndividualMatrices.Checked) Then
