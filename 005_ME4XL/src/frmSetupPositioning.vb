@@ -21,6 +21,7 @@ Public Class frmSetupPositioning
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         'This prevents some display problems when moving the dialog box
         Dim gp As System.Drawing.Drawing2D.GraphicsPath = New System.Drawing.Drawing2D.GraphicsPath()
+        gp.Dispose()
     End Sub
 
     Private Sub frmSetupPositioning_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
