@@ -56,6 +56,7 @@ Public Class frmTutorial
         Else
             subkey.SetValue("TutorialReminders", sReminders)
         End If
+        subkey.Close()
 
     End Sub
     ''' <summary>
