@@ -110,15 +110,18 @@ Public Class usrLCVariables
     Private Sub txtParam1_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtParam1.Validating
         Try
             If Me.cmbType.SelectedItem = "Discrete" Then
-                brain.dRange(iNum) = CInt(Me.txtParam1.Text)
                 ' CInt rounds, so a fraction fails this test: "2.5" gives 2 against 2.5 and is
                 ' refused.
                 If CInt(Me.txtParam1.Text) <> CDbl(Me.txtParam1.Text) Then
                     e.Cancel = True
                     Me.ErrorProvider1.SetError(txtParam1, "Must be an integer")
+                Else
+                    brain.dRange(iNum) = CInt(Me.txtParam1.Text)
                 End If
             ElseIf Me.cmbType.SelectedItem = "Real Scalar" Then
                 brain.dZero(iNum) = CDbl(Me.txtParam1.Text)
+            ElseIf Me.cmbType.SelectedItem = "Real Continuous" Then
+                brain.dError(iNum) = CDbl(Me.txtParam1.Text)
             End If
         Catch ex As Exception
             e.Cancel = True
