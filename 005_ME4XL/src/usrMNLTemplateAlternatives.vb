@@ -143,6 +143,7 @@ Partial Public Class usrMNLTemplateAlternatives
         Dim i As New InstallInfo
         ' The help file is looked up in the install folder.
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
 
     End Sub
 
