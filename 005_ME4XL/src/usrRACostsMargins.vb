@@ -61,6 +61,15 @@ Public Class usrRACostsMargins
         lblMarginPerOutcome.Text = "Gross Margin per " & m_parentForm.SelectOptions.txtOutcomeUnit.Text
         iSegments = m_parentForm.SelectSegments.SegmentList.count
 
+        If segmentArray IsNot Nothing Then
+            For Each oldRow As usrRASegment In segmentArray
+                If oldRow IsNot Nothing Then
+                    RemoveHandler oldRow.ChangeValueForAll, AddressOf segmentArray_ChangeValueForAll
+                    oldRow.Dispose()
+                End If
+            Next
+        End If
+
         ' The upper bound is one less than the count, so zero segments give an empty array with
         ' upper bound -1, and the indexed properties below then throw.
         ReDim segmentArray(iSegments - 1)
