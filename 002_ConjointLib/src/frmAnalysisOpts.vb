@@ -241,6 +241,7 @@ Public Class frmAnalysisOpts
     UpdateBaseRevenueEnabled()
     ' put the current revenue setting
     txtBaseRevenue.Text = m_BaseRevenue.ToString
+    MyBase.OnLoad(e)
   End Sub
 
   Private Sub txtBaseRevenue_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtBaseRevenue.Validating

@@ -7,6 +7,7 @@ Public Class frmGenStudyDesignTmplWizExpert
 
         'SET BASE LOCATION OF MANUAL TO LOOK FOR TOPIC UNDER
         HelpProvider4Me.HelpNamespace = ConjointLib.InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
 
     End Sub
 

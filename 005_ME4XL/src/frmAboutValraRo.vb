@@ -17,6 +17,7 @@ Public Class frmAboutValraRo
         'The strings could be read from a resource file.
         LinkURL.Links.Item(0).LinkData = "http://www.vendor.example/"
         LinkEmail.Links.Item(0).LinkData = "mailto:info@vendor.example?subject=About ValraRo"
+        MyBase.OnLoad(e)
     End Sub
 
     Private Sub LinkEmail_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkEmail.LinkClicked

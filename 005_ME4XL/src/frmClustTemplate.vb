@@ -30,6 +30,7 @@ Public Class frmClustTemplate
         Me.numSubjects.Maximum = maxR - 4
         Me.numDescriptors.Maximum = maxC - 2
         Me.numDiscriminators.Maximum = maxC - 2
+        MyBase.OnLoad(e)
 
     End Sub
 

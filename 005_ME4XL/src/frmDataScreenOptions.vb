@@ -72,6 +72,7 @@ Partial Public Class frmDataScreenOptions
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         Dim anInstallInfoOBJ As New InstallInfo
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
 
     End Sub
 End Class

@@ -101,6 +101,7 @@ Public Class frmDataScreeningSelectTask
 		Me.HelpProvider4Me.HelpNamespace = info.GetPath(False) & "MExl.chm"
 
 		Me.UpdateRowsAffected()
+		MyBase.OnLoad(e)
 	End Sub
 
 	Private Sub NumDelThreshold_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumDelThreshold.ValueChanged, NumDelThreshold.EnabledChanged

@@ -51,6 +51,7 @@ Partial Public Class frmDeleteColumnOption
         Dim anInstallInfoOBJ As New InstallInfo
 
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
 
     End Sub
 

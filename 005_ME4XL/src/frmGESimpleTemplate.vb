@@ -13,6 +13,7 @@ Public Class frmGESimpleTemplate
         Dim ii As New InstallInfo
         ' Help file path is set here; the designer sets only the topic keyword.
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
 
     End Sub
 

@@ -64,6 +64,7 @@ Public Class frmPositioningView
 
         System.Diagnostics.Trace.WriteLine("          frmPositioningView: Set help path")
         System.Diagnostics.Trace.Flush()
+        MyBase.OnLoad(e)
 
     End Sub
 End Class

@@ -163,5 +163,6 @@ Public Class usrGETemplateSelHorFactors
           Dim oInstallInfo As New InstallInfo
 
           HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+          MyBase.OnLoad(e)
      End Sub
 End Class

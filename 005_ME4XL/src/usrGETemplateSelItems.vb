@@ -240,6 +240,7 @@ Public Class usrGETemplateSelItems
         Dim myInstallInfo As InstallInfo = New InstallInfo()
         ' The help keyword set in the designer is looked up in this file under the install path.
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
 
     End Sub
 

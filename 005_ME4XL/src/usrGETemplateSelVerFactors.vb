@@ -188,6 +188,7 @@ Public Class usrGETemplateSelVerFactors
         Dim initHelp As New InstallInfo
         ' Set the custom help file.
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
     End Sub
 #End Region
 

@@ -165,6 +165,7 @@ Public Class usrGETemplateSelWeights
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         Dim ME4XL_info As New InstallInfo
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
     End Sub
 
 End Class

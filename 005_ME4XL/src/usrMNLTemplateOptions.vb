@@ -58,6 +58,7 @@ Public Class usrMNLTemplateOptions
         Dim ii As New InstallInfo
         ' The help file path is known only at run time; the designer sets just the topic.
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
+        MyBase.OnLoad(e)
     End Sub
 #End Region
 End Class
