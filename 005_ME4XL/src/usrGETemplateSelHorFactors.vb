@@ -18,6 +18,7 @@ Public Class usrGETemplateSelHorFactors
                'add only if is not already in list
                If lst_Items.FindStringExact(cmb_Items.Text.Trim) = -1 Then
                     lst_Items.Items.Add(cmb_Items.Text.Trim)
+                    lst_Items_SelectedIndexChanged(Nothing, Nothing)
                     ' Clearing the text fires cmb_Items_TextChanged, which disables Add until
                     ' something new is typed.
                     cmb_Items.Text = String.Empty

@@ -107,6 +107,7 @@ Public Class usrGETemplateSelItems
             ' button's Enabled state. A duplicate only beeps and leaves the text in place.
             If Me.lst_Items.FindStringExact(Me.txt_Items.Text.Trim) = ListBox.NoMatches Then
                 Me.lst_Items.Items.Add(Me.txt_Items.Text.Trim)
+                lst_Items_SelectedIndexChanged(Nothing, Nothing)
                 ' Clearing the box raises TextChanged, which disables Add again until new text is
                 ' typed.
                 Me.txt_Items.Text = String.Empty

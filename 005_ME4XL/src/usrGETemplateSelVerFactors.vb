@@ -60,6 +60,7 @@ Public Class usrGETemplateSelVerFactors
             If lst_Items.FindStringExact(cmb_Items.Text.Trim) = -1 Then
                 ' Successful -- add the item to the listbox and clear out the combobox
                 lst_Items.Items.Add(cmb_Items.Text.Trim)
+                lst_Items_SelectedIndexChanged(Nothing, Nothing)
                 ' Clearing the combo raises its TextChanged, which disables Add until new text is
                 ' typed or picked.
                 cmb_Items.Text = String.Empty

@@ -40,6 +40,7 @@ Public Class usrGETemplateSelWeights
             ' weights" and only beeps.
             If lst_Items.FindStringExact(cmb_Items.Text.Trim) = -1 Then
                 lst_Items.Items.Add(cmb_Items.Text.Trim)
+                lst_Items_SelectedIndexChanged(Nothing, Nothing)
                 ' Clearing the text raises TextChanged, which disables Add until a new name is
                 ' typed.
                 cmb_Items.Text = String.Empty

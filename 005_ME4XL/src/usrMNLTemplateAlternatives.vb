@@ -23,6 +23,7 @@ Partial Public Class usrMNLTemplateAlternatives
             ' duplicate only beeps and leaves the text box as typed.
             If lst_Alternatives.FindStringExact(txt_NewAlt.Text.Trim) = -1 Then
                 lst_Alternatives.Items.Add(txt_NewAlt.Text.Trim)
+                lst_Alternatives_SelectedIndexChanged(Nothing, Nothing)
                 Me.txt_NewAlt.Text = String.Empty
                 txt_NewAlt.Focus()
                 CheckData()

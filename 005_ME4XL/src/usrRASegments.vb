@@ -112,6 +112,7 @@ Public Class usrRASegments
             intIndexOfNewSegmentAlreadyinList = lstSegments.FindStringExact(txtSegment.Text.Trim)
             If intIndexOfNewSegmentAlreadyinList = -1 Then
                 lstSegments.Items.Add(txtSegment.Text.Trim)
+                lstSegments_SelectedIndexChanged(Nothing, Nothing)
                 txtSegment.Text = String.Empty
                 txtSegment.Focus()
                 CheckData()
