@@ -1148,14 +1148,14 @@ Public Class LatentClass
             End If
             For j = 0 To _attrCountDisc - 1 ' Get each segm variable
                 wks.Cells(line + j + 1, 3 + index).Value = __clusterAvgsDisc(i, j)
-                If __clusterAvgsDisc(i, j) < __clusterAvgsDisc(nc, j) - 1.96 * Math.Sqrt(__varianceDisc(j)) / Math.Sqrt(_attrCountDisc) Then
-                    If __clusterAvgsDisc(i, j) < __clusterAvgsDisc(nc, j) - 2.576 * Math.Sqrt(__varianceDisc(j)) / Math.Sqrt(_attrCountDisc) Then
+                If __clusterAvgsDisc(i, j) < __clusterAvgsDisc(nc, j) - 1.96 * Math.Sqrt(__varianceDisc(j)) / Math.Sqrt(__clusterSizes(i)) Then
+                    If __clusterAvgsDisc(i, j) < __clusterAvgsDisc(nc, j) - 2.576 * Math.Sqrt(__varianceDisc(j)) / Math.Sqrt(__clusterSizes(i)) Then
                         wks.Cells(line + j + 1, 3 + index).Font.FontStyle = "Italic"
                     End If
                     wks.Cells(line + j + 1, 3 + index).Font.Bold = True
                     wks.Cells(line + j + 1, 3 + index).Font.ColorIndex = 3
-                ElseIf __clusterAvgsDisc(i, j) > __clusterAvgsDisc(nc, j) + 1.96 * Math.Sqrt(__varianceDisc(j)) / Math.Sqrt(_attrCountDisc) Then
-                    If __clusterAvgsDisc(i, j) > __clusterAvgsDisc(nc, j) + 2.576 * Math.Sqrt(__varianceDisc(j)) / Math.Sqrt(_attrCountDisc) Then
+                ElseIf __clusterAvgsDisc(i, j) > __clusterAvgsDisc(nc, j) + 1.96 * Math.Sqrt(__varianceDisc(j)) / Math.Sqrt(__clusterSizes(i)) Then
+                    If __clusterAvgsDisc(i, j) > __clusterAvgsDisc(nc, j) + 2.576 * Math.Sqrt(__varianceDisc(j)) / Math.Sqrt(__clusterSizes(i)) Then
                         wks.Cells(line + j + 1, 3 + index).Font.FontStyle = "Italic"
                     End If
                     wks.Cells(line + j + 1, 3 + index).Font.Bold = True
