@@ -350,7 +350,7 @@ Partial Public Class CLVAnalysis
             xlApp.ScreenUpdating = True
 
         Catch e
-
+            If xlApp IsNot Nothing Then xlApp.ScreenUpdating = True
             Trace.WriteLine("    Exception in CLVAnalysis::RunAnalysis:")
             Trace.WriteLine(e.ToString())
             Trace.Flush()

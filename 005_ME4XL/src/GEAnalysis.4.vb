@@ -117,6 +117,7 @@ Partial Public Class GEAnalysis
             Trace.WriteLine("    Failed adding workbook " & Now.ToString("H:mm:ss:ffff"))
             Trace.WriteLine(ex4.ToString)
             Trace.Flush()
+            Throw
         End Try
         Trace.WriteLine("    Added workbook " & Now.ToString("H:mm:ss:ffff"))
         Trace.Flush()
