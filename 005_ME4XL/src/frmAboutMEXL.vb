@@ -320,7 +320,11 @@ Public Class frmAboutMEXL
     Private Sub linkBook_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkBook.LinkClicked
         Dim target As String = CType(e.Link.LinkData, String)
         ' Open the URL in a browser.
-        Process.Start(target)
+        Try
+            Process.Start(target)
+        Catch ex As Exception
+
+        End Try
     End Sub
 #Region "Button definitions"
     ''' <summary>
