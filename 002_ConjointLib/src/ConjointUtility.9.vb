@@ -253,6 +253,7 @@ Partial Public Class ConjointUtility
 
             If Val(strFR) <> 0 Then
                 MsgBox("Util Error " & ierr.ToString())
+                ioWeights.Close()
                 Return False
             End If
 

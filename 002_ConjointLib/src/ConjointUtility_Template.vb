@@ -170,6 +170,7 @@ Partial Public Class ConjointUtility
                         frmBaseProfiles.setHasNext(False)
                     End If
                     response = frmBaseProfiles.ShowDialog
+                    frmBaseProfiles.Dispose()
                     ' Cancel on either profile dialog ends the wizard before any template is
                     ' built.
                     If response = Windows.Forms.DialogResult.Cancel Then
@@ -196,6 +197,7 @@ Partial Public Class ConjointUtility
                         frmBaseProfiles.setComboboxesForNew()
                         frmBaseProfiles.setHasNext(False)
                         response = frmBaseProfiles.ShowDialog
+                        frmBaseProfiles.Dispose()
                         If response = Windows.Forms.DialogResult.Cancel Then
                             Exit Sub
                         ElseIf response = Windows.Forms.DialogResult.Yes Then

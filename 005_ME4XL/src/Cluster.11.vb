@@ -302,6 +302,7 @@ Partial Public Class Cluster
         If RunFactor <> DialogResult.OK Then Exit Function
 
         nFactor = Math.Min(CInt(frmF.numFactors.Value), nVars)
+        frmF.Dispose()
         FACTOR(ret, segFile, "", segFile & ".scores", segFile & ".factordia", CLng(nObs), CLng(nVars), CLng(nFactor))
         If ret <> 0 Then
             MsgBox(FortranErrorDat.ToString(CInt(ret)), MsgBoxStyle.Exclamation, "Marketing Engineering for Excel Error")

@@ -641,6 +641,7 @@ Public Class MissingValues
             NoOutput = True
             _Retry = False
         End If
+        SelTask.Dispose()
 
     End Sub
 

@@ -246,6 +246,7 @@ Public Class MultipleRegression
             ' Modal, so imputation waits for the user's choice.
             RSquarePrompt.ShowDialog()
             _PoorFitSelected = RSquarePrompt.PoorFitOption
+            RSquarePrompt.Dispose()
 
             Select Case _PoorFitSelected
                 Case enPoorFitOptions.AbortWithNoOutput
