@@ -278,8 +278,9 @@ Public Class ConjointTests
                                                             UiDriver.Find(Of CheckBox)(f, "chkMarketShares").Checked = True
                                                             UiDriver.Find(Of Button)(f, "Button7").PerformClick()
                                                         End Sub)
+                ' The alpha rule's market shares (the fourth prompt) are selected without their label.
                 For i = 1 To 5
-                    SavedRange(ui)
+                    If rule = "rbAlphaRule" And i = 4 Then Range(ui, "C24:E24") Else SavedRange(ui)
                 Next
                 h.Click("conjRunAnalysisButton_Click")
                 Assert.Equal(0, ui.Pending)
