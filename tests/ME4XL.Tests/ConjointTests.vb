@@ -105,9 +105,10 @@ Public Class ConjointTests
     End Sub
 
     ' Create Analysis Template on the part worths: three existing products, one new.
-    Private Shared Sub AnalysisTemplate(ByVal ui As UiDriver, ByVal h As AddInHost)
+    Private Shared Sub AnalysisTemplate(ByVal ui As UiDriver, ByVal h As AddInHost, Optional ByVal revenue As Boolean = False)
         ui.Answer(Of ConjointLib.frmGenAnalysisTmplOpts)(Sub(f)
                                                            UiDriver.Find(Of CheckBox)(f, "chkAlphaRule").Checked = True
+                                                           UiDriver.Find(Of CheckBox)(f, "chkRevenuePotentials").Checked = revenue
                                                            UiDriver.Find(Of CheckBox)(f, "chkNewProductProfiles").Checked = True
                                                            UiDriver.Find(Of Button)(f, "Button7").PerformClick()
                                                        End Sub)
@@ -302,6 +303,37 @@ Public Class ConjointTests
             ' share of utility (alpha = 1) does.
             Dim miss = Function(p As Double()) p.Select(Function(x, i) (x - actual(i) / 100) ^ 2).Sum()
             Assert.True(miss(results("rbAlphaRule")(0)) < miss(results("rbShareOfPref")(0)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RevenuePotentialsTypedIntoTheTemplateReachTheSimulation()
+        Using ui As New UiDriver()
+            Dim h = Host(ui)
+            RatedTemplate(ui, h)
+            EstimatePartWorths(ui, h, "rbRatings", 3)
+            AnalysisTemplate(ui, h, True)
+            Dim ws As Excel.Worksheet = h.App.ActiveWorkbook.Sheets(1)
+            For r = 1 To 40
+                For c = 1 To 12
+                    If CStr(ws.Cells(r, c).Value) Like "Enter incremental revenue*" Then ws.Cells(r, c).Value = 5
+                Next
+            Next
+            ui.Answer(Of ConjointLib.frmAnalysisOpts)(Sub(f)
+                                                        UiDriver.Find(Of RadioButton)(f, "rbWithNewProds").Checked = True
+                                                        UiDriver.Find(Of RadioButton)(f, "rbShareOfPref").Checked = True
+                                                        UiDriver.Find(Of CheckBox)(f, "chkIncrRev").Checked = True
+                                                        UiDriver.Find(Of CheckBox)(f, "chkMarketShares").Checked = False
+                                                        UiDriver.Find(Of Button)(f, "Button7").PerformClick()
+                                                    End Sub)
+            ' Design, revenue potentials, part worths, existing products, new products.
+            For i = 1 To 5
+                SavedRange(ui)
+            Next
+            h.Click("conjRunAnalysisButton_Click")
+            Assert.Equal(0, ui.Pending)
+            Assert.Empty(ui.Messages)
+            Assert.Equal("Market Share and Revenue Simulations", Cell(h.App, "B10"))
         End Using
     End Sub
 
