@@ -162,7 +162,10 @@ Public Class ClusterTests
         Using ui As New UiDriver()
             Dim host As New AddInHost(ui)
             Dim wb = TypedTemplate(host, ui, False)
+            ' R3's Service and R5's Quality are empty; R5's Service is a real 0.
             wb.Worksheets("Segmentation Data").Range("E7").Value = Nothing
+            wb.Worksheets("Segmentation Data").Range("D9").Value = Nothing
+            wb.Worksheets("Segmentation Data").Range("E9").Value = 0
             AnswerOptions(ui, False, False, False)
             AnswerRange(ui, SegRange)
             ui.Answer(Of ME4XL.frmDataScreeningSelectTask)(Sub(f)
@@ -174,9 +177,11 @@ Public Class ClusterTests
             Dim ws As Excel.Worksheet = host.App.ActiveWorkbook.Worksheets("Segmentation Results")
             AssertTwoGroups(Members(ws))
             ' R3's Service is predicted by the least-squares fit of Service on Price and Quality over
-            ' the eleven complete rows (computed by hand: 4.167964).
+            ' the ten complete rows (computed by hand: 4.051022), R5's Quality likewise (2.624801).
             Dim data As Excel.Worksheet = host.App.ActiveWorkbook.Worksheets("Data")
-            Assert.Equal(4.167964, CDbl(data.Range("E7").Value), 5)
+            Assert.Equal(4.051022, CDbl(data.Range("E7").Value), 5)
+            Assert.Equal(2.624801, CDbl(data.Range("D9").Value), 5)
+            Assert.Equal(0.0, CDbl(data.Range("E9").Value))
         End Using
     End Sub
 
@@ -242,6 +247,8 @@ Public Class ClusterTests
                 ws.Cells(2 + i, 6).Value = If(hi, 50.0, 25.0) + (i * 13) Mod 9
                 ws.Cells(2 + i, 7).Value = 40.0 + (i * 17) Mod 23
             Next
+            ' R1 gave no Price.
+            ws.Range("B2").Value = Nothing
             AnswerRange(ui, "$A$1:$C$31")
             ui.Answer(Of ME4XL.frmLatentClass)(Sub(f)
                                                  UiDriver.Find(Of CheckBox)(f, "chkNumSeg").Checked = True
@@ -267,8 +274,11 @@ Public Class ClusterTests
             Assert.Equal(15, CInt(res.Range("D5").Value))
             Dim price As Excel.Range = res.Cells.Find("Price")
             Dim means = {CDbl(price.Offset(0, 2).Value), CDbl(price.Offset(0, 3).Value)}.OrderBy(Function(x) x).ToArray()
-            Assert.Equal(2.0, means(0), 0)
+            ' R1's missing Price is left out of its class mean: the other fourteen average 2.0357.
+            Assert.Equal(2.0357, means(0), 4)
             Assert.Equal(8.0, means(1), 0)
+            ' Both classes' Price means lie far from the overall mean for classes of 15, so both are flagged.
+            Assert.True(CBool(price.Offset(0, 2).Font.Bold) And CBool(price.Offset(0, 3).Font.Bold))
             ' Membership probabilities: each respondent belongs to its group's class.
             Dim members As Excel.Range = res.Cells.Find("Cluster membership")
             Dim first = CInt(members.Offset(1, 0).Value)
