@@ -186,6 +186,30 @@ Public Class ClusterTests
     End Sub
 
     <Fact>
+    Public Sub AConstantDiscriminationVariableIsDeletedWhenTheUserAgrees()
+        AddInHost.TutorialReminders("all")
+        Using ui As New UiDriver()
+            Dim host As New AddInHost(ui)
+            Dim wb = TypedTemplate(host, ui, True)
+            For i = 0 To 11
+                wb.Worksheets("Discrimination Data").Cells(5 + i, 4).Value = 50
+            Next
+            AnswerOptions(ui, False, False, True)
+            AnswerRange(ui, SegRange)
+            AnswerRange(ui, DiscRange)
+            ui.Answer(Of ME4XL.frmDataScreeningDeletePrompt)(Sub(f) UiDriver.Find(Of Button)(f, "btnYes").PerformClick())
+            ui.Answer(Of ME4XL.frmDataScreenOptions)(Sub(f) UiDriver.Find(Of Button)(f, "cmdOK").PerformClick())
+            host.Click("clustRunCommandBarButton_Click")
+            Assert.Equal(0, ui.Pending)
+            Assert.Empty(ui.Messages)
+            Dim ws As Excel.Worksheet = host.App.ActiveWorkbook.Worksheets("Segmentation Results")
+            Dim disc As Excel.Range = ws.Cells.Find("Discrimination Variables")
+            Assert.Equal("Age", disc.Offset(3, 0).Value)
+            Assert.Null(disc.Offset(4, 0).Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RunClassificationAssignsNewObservationsToTheNearestSegment()
         AddInHost.TutorialReminders("all")
         Using ui As New UiDriver()
