@@ -142,7 +142,8 @@ Public Class GETests
                 hr.Cells(1, i + 2).Value = names(i)
                 ms.Cells(2, i + 1).Value = 5 * (i + 1)
             Next
-            hw.Cells(1, 1).Value = "Finance"
+            ' A "/" cannot stand in a sheet name, so the chart's name leaves it out.
+            hw.Cells(1, 1).Value = "Fin/Ops"
             hw.Cells(1, 2).Value = "Growth"
             Fill(hr, 2, 2, hRatings)
             Fill(hw, 2, 1, hWeights)
@@ -167,7 +168,7 @@ Public Class GETests
 
             Assert.Equal(2, wb.Charts.Count)
             For k = 0 To 1
-                Dim chrt = DirectCast(wb.Sheets("GE Matrix " & (k + 1) & " (" & {"Finance", "Growth"}(k) & ")"), Excel.Chart)
+                Dim chrt = DirectCast(wb.Sheets("GE Matrix " & (k + 1) & " (" & {"FinOps", "Growth"}(k) & ")"), Excel.Chart)
                 Assert.Equal(Excel.XlChartType.xlBubble3DEffect, chrt.ChartType)
                 Assert.Equal(3, chrt.SeriesCollection.Count)
                 For i = 0 To 2
