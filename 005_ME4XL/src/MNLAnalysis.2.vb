@@ -233,6 +233,7 @@ Partial Public Class MNLAnalysis
                         Trace.WriteLine("    Selected Choice Cell Range " & Now.ToString("H:mm:ss:ffff"))
                         Trace.Flush()
                     Else
+                        xlApp.DisplayAlerts = bDisplayAlerts
                         Exit Sub
                     End If
 

@@ -395,12 +395,12 @@ SelectRanges:
             Dim recAdd2 As String = String.Empty
             Dim outValue As String = String.Empty
             If _relativeEffort Then
-                recAdd2 = "/'" & baseRangeRef.Worksheet.Name & "'!" & baseRangeRef.Cells(2, i).AddressLocal()
+                recAdd2 = "/'" & CStr(baseRangeRef.Worksheet.Name).Replace("'", "''") & "'!" & baseRangeRef.Cells(2, i).AddressLocal()
             End If
             Dim strFormat As String = calrange.Cells(2, 2).NumberFormat
             If frmCal.cbFunction.Checked = False Or Not (_relativeOutcome = _relativeEffort And Not _relativeOutcome) And Not bHoldingValue Then
                 ' When set, the whole curve is multiplied by the base outcome cell.
-                outValue = "'" & baseRangeRef.Worksheet.Name & "'!" & baseRangeRef.Cells(3, i).AddressLocal() & "*"
+                outValue = "'" & CStr(baseRangeRef.Worksheet.Name).Replace("'", "''") & "'!" & baseRangeRef.Cells(3, i).AddressLocal() & "*"
             End If
             recaddress = recaddress & recAdd2
 
@@ -413,7 +413,7 @@ SelectRanges:
                 Case ResponseModel.AdBudg
                     If frmCal.cbFunction.Checked = False Then
                         If _relativeEffort = False Then
-                            recaddress = recaddress & "/'" & baseRangeRef.Worksheet.Name & "'!" & baseRangeRef.Cells(2, i).AddressLocal()
+                            recaddress = recaddress & "/'" & CStr(baseRangeRef.Worksheet.Name).Replace("'", "''") & "'!" & baseRangeRef.Cells(2, i).AddressLocal()
                         End If
                         ' The constant term adds the gap between the reference-row outcome and the
                         ' model value at effort 1, since effort here is divided by the base
