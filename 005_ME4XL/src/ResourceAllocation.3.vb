@@ -182,8 +182,8 @@ Partial Public Class ResourceAllocation
                                 ' above the first row of the base outcome range. The sheet name
                                 ' comes from the base effort range. The addresses are made
                                 ' relative by stripping the dollar signs.
-                                rngLocal.Formula = "= " & _sSumOfBaseEffortRange.Worksheet.Name & "!" & _
-                                        _sSumOfBaseOutcomeRange.Cells.Item(j, iSeg + 1).Address(, , Excel.XlReferenceStyle.xlA1).Replace("$", "")
+                                rngLocal.Formula = "= " & _rngSumOfBaseEffort.Worksheet.Name & "!" & _
+                                        _rngSumOfBaseOutcome.Cells.Item(j, iSeg + 1).Address(, , Excel.XlReferenceStyle.xlA1).Replace("$", "")
                                 SetCell(_rngTmpl.Offset(_iRow + 5, dSecondCol), "Saturation", 10, False, False, 0, False, True, Excel.XlHAlign.xlHAlignCenter, Excel.XlHAlign.xlHAlignCenter, "General")
 
                             Case enCalibration.Relative
@@ -219,8 +219,8 @@ Partial Public Class ResourceAllocation
                                 ' j is 1 here, so this reads the first row of the base outcome
                                 ' range. Only the current-effort row is pre-filled, and the other
                                 ' outcome rows are left for the user.
-                                rngLocal.Formula = "= " & _sSumOfBaseOutcomeRange.Worksheet.Name & "!" & _
-                                            _sSumOfBaseOutcomeRange.Cells.Item(j, iSeg + 1).Address(, , Excel.XlReferenceStyle.xlA1).Replace("$", "")
+                                rngLocal.Formula = "= " & _rngSumOfBaseOutcome.Worksheet.Name & "!" & _
+                                            _rngSumOfBaseOutcome.Cells.Item(j, iSeg + 1).Address(, , Excel.XlReferenceStyle.xlA1).Replace("$", "")
 
                             Case enCalibration.Relative
                                 rngLocal = _wksRACali.Range(_rngTmpl.Offset(_iRow + 1, dSecondCol), _

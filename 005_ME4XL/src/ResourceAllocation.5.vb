@@ -15,8 +15,8 @@ Partial Public Class ResourceAllocation
 
     ' Strings holding template labels
 
-    Private _sSumOfBaseEffortRange As Object
-    Private _sSumOfBaseOutcomeRange As Object
+    Private _rngSumOfBaseEffort As Object
+    Private _rngSumOfBaseOutcome As Object
     Private _sSumOfRecommendedEffortRange As String
     Private _sSumOfRecommendedOutcomeRange As String
     Private _sSumOfCostRange As String
@@ -122,10 +122,10 @@ Partial Public Class ResourceAllocation
         ' The totals are written only after all three sections exist. Removing "$" makes the
         ' references relative. The base ranges are Range objects and need .Address, while the
         ' recommended ones are already strings.
-        _rngTotalBaseEffort.Formula = "=SUMPRODUCT(" & _sSumOfBaseEffortRange.Address(, , Excel.XlReferenceStyle.xlA1).Replace("$", "") & "," & _sSumOfCostRange & ")"
+        _rngTotalBaseEffort.Formula = "=SUMPRODUCT(" & _rngSumOfBaseEffort.Address(, , Excel.XlReferenceStyle.xlA1).Replace("$", "") & "," & _sSumOfCostRange & ")"
         ' Locking only takes effect once the sheet is protected.
         _rngTotalBaseEffort.Locked = True
-        _rngTotalBaseOutcome.Formula = "=SUMPRODUCT(" & _sSumOfBaseOutcomeRange.Address(, , Excel.XlReferenceStyle.xlA1).Replace("$", "") & "," & _sSumOfMarginRange & ")"
+        _rngTotalBaseOutcome.Formula = "=SUMPRODUCT(" & _rngSumOfBaseOutcome.Address(, , Excel.XlReferenceStyle.xlA1).Replace("$", "") & "," & _sSumOfMarginRange & ")"
         _rngTotalBaseOutcome.Locked = True
         _rngTotalRecommendedEffort.Formula = "=SUMPRODUCT(" & _sSumOfRecommendedEffortRange.Replace("$", "") & "," & _sSumOfCostRange & ")"
         _rngTotalRecommendedEffort.Locked = True

@@ -204,8 +204,8 @@ Partial Public Class ResourceAllocation
 
                 ' Effort and outcome rows across the segment columns only; the total cells are
                 ' kept separately below.
-                _sSumOfBaseEffortRange = _wksRATmpl.range(_rngTmpl.Offset(_iRow + 1, _iCol + 1), _rngTmpl.Offset(_iRow + 1, _iCol + _iSegments))
-                _sSumOfBaseOutcomeRange = _wksRATmpl.range(_rngTmpl.Offset(_iRow + 2, _iCol + 1), _rngTmpl.Offset(_iRow + 2, _iCol + _iSegments))
+                _rngSumOfBaseEffort = _wksRATmpl.range(_rngTmpl.Offset(_iRow + 1, _iCol + 1), _rngTmpl.Offset(_iRow + 1, _iCol + _iSegments))
+                _rngSumOfBaseOutcome = _wksRATmpl.range(_rngTmpl.Offset(_iRow + 2, _iCol + 1), _rngTmpl.Offset(_iRow + 2, _iCol + _iSegments))
                 _rngTotalBaseEffort = _wksRATmpl.Range(_rngTmpl.Offset(_iRow + 1, _iCol + _iSegments + 1), _rngTmpl.Offset(_iRow + 1, _iCol + _iSegments + 1))
                 _rngTotalBaseOutcome = _wksRATmpl.Range(_rngTmpl.Offset(_iRow + 2, _iCol + _iSegments + 1), _rngTmpl.Offset(_iRow + 2, _iCol + _iSegments + 1))
 
