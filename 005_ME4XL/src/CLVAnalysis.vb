@@ -200,8 +200,8 @@ Partial Public Class CLVAnalysis
                         ' address, e.g. sheet Data with $A$1:$E$5 gives ''Data'!$A$1:$E$5.
                         SelCLVPref.SegmentDescriptionCellRange = "''" + varUserInputRange.Worksheet.Name.ToString + "'!" + varUserInputRange.Address.ToString
                         _rngSeg = varUserInputRange                 ' set global var
-                        ' One row of the selection is a header, so segments are rows minus one; a
-                        ' selection of A1:E5 gives 4 segments.
+                        ' The last row of the selection is the lost customers, so segments are rows
+                        ' minus one; a selection of A1:E5 gives 4 segments.
                         _iSegments = _rngSeg.Columns.Item(1).Rows.Count - 1
                         SelCLVPref.NoOfSegments = _iSegments
 
