@@ -73,7 +73,6 @@ Partial Public Class BassAnalysis
                 System.Diagnostics.Trace.WriteLine("    Selecting Forecasting Scenario Cell Range " & Now.ToString("H:mm:ss:ffff"))
                 System.Diagnostics.Trace.Flush()
 
-                Dim inputInfo As New InstallInfo
                 Dim RangePromptText As String = "Please select Cell Range to copy the selected Parameters." & vbCrLf & vbCrLf & "The Cells(4 rows) will contain Product Name, Market Potential (unchanged), and p and q Parameters."
                 If useInputBox Then
                     'If the hidden worksheet cannot be found then the user is presented with an input box.

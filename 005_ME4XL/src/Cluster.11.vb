@@ -22,7 +22,6 @@ Partial Public Class Cluster
         Dim frmSetup As New frmClustAnalysis
         Dim rngData As Object = Nothing
         Dim rngDisc As Object = Nothing
-        Dim install As New InstallInfo
         Dim ehlpPath As String = InstallInfo.GetPath(False) & "MExl.chm"
         Dim lblAvail As MissingValues.enLabelsAvailability
         Dim segFile As String = "", discFile As String = ""

@@ -43,7 +43,6 @@ Partial Public Class Cluster
 
         'stuff 
         Dim default1 As Integer
-        Dim install As New InstallInfo
         Dim ehlpPath As String = InstallInfo.GetPath(False) & "MExl.chm"
 
         'dim's for computations 

@@ -18,7 +18,6 @@ Partial Public Class GEAnalysis
     End Function
 
     Private Function GetImagePath() As String
-        Dim info As InstallInfo = New InstallInfo
 
         '04-08-2011: GE Colors
         Dim imgPath As String = InstallInfo.GetPath(False) & "GEbackground.bmp"

@@ -162,7 +162,6 @@ Partial Public Class MNLAnalysis
                 Trace.WriteLine("    Selecting Choice Cell Range " & Now.ToString("H:mm:ss:ffff"))
                 Trace.Flush()
 
-                Dim objChoiceRng As InstallInfo = New InstallInfo
 
                 ' bring up the FINK selection screen
 

@@ -96,7 +96,6 @@ Partial Public Class Positioning
 
     Public Sub AddMktText(ByRef varchart As Object)
         Dim newDirectory As String
-        Dim installer As New InstallInfo
         newDirectory = InstallInfo.GetPath(False)
         Dim mktText As Object
         ' Places the top-left corner at 6% of the plot area's width and 90% of its height.

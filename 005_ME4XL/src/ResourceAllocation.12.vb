@@ -23,7 +23,6 @@ Partial Public Class ResourceAllocation
         Dim dataRange As Object
         Dim RecommendedDataRange As Object
         Dim TargetCellRange As Object
-        Dim oInstallInfo As New InstallInfo()
         helpFile = InstallInfo.GetPath(False) & "ME4XL.chm"
         Dim iTimeOut As Integer = 8000
         dataRange = Nothing

@@ -22,7 +22,6 @@ Partial Public Class ResourceAllocation
 
         Dim frmCal As New frmRACalibrate
         Try
-        Dim info As New InstallInfo
 
         Dim wb As Workbook = applicationObject.ActiveWorkbook
         If Not Utils.ValidWB(wb) Then Exit Sub

@@ -133,7 +133,6 @@ Public Class frmBASSAnalysis
 
     Private Sub frmBASSAnalysis_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Initialize Help File
-        Dim oInstallInfo As New InstallInfo
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
     End Sub
 

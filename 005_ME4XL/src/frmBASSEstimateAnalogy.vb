@@ -12,7 +12,6 @@ Public Class frmBASSEstimateAnalogy
         ParseProductFile()
         Call FillProductCategory()
         lstProducts.SelectedIndex = 0
-        Dim info As New InstallInfo()
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
     End Sub
 
@@ -120,7 +119,6 @@ Public Class frmBASSEstimateAnalogy
     Private Sub ParseProductFile()
         Dim strData As String
         Dim strImportFile As String
-        Dim info As New InstallInfo
 
         'reading data from the file stored in application directory
         strImportFile = InstallInfo.GetPath(False) & "pq.txt"

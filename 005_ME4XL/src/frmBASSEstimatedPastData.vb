@@ -31,7 +31,6 @@ Public Class frmBASSEstimatedPastData
 
 #Region "Form Loading"
     Private Sub frmBASSEstimatedPastData_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim thisInstall As New InstallInfo
         ' The designer sets only the help topic keyword; the .chm path is set here at load.
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
 

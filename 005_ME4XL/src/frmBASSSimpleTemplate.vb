@@ -140,7 +140,6 @@ Public Class frmBASSSimpleTemplate
 
     Private Sub frmBASSSimpleTemplate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' set helpfile
-        Dim ii As New InstallInfo
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
     End Sub
 End Class

@@ -32,7 +32,6 @@ Public Class frmCLVAnalysis
     End Property
 
     Private Sub frmCLVAnalysis_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim ii As New InstallInfo
         ' The help file is resolved from the install path each time the form loads.
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
     End Sub

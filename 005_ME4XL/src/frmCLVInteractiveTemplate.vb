@@ -14,7 +14,6 @@ Public Class frmCLVInteractiveTemplate
     End Property
 
     Private Sub frmCLVInteractiveTemplate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim oInst As New InstallInfo
         ' The path from GetPath must end with a separator, because the file name is appended
         ' directly.
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"

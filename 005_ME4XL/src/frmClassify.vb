@@ -5,7 +5,6 @@
 Public Class frmClassify
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-        Dim install As InstallInfo = New InstallInfo()
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
         MyBase.OnLoad(e)
     End Sub

@@ -26,7 +26,6 @@ Partial Public Class frmClustAnalysis
     End Sub
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-        Dim install As InstallInfo = New InstallInfo()
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
         If (Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font) Then
             System.Diagnostics.Trace.WriteLine(String.Format("fCA-oL00000 Is Font: [{0}][{1}]", Me.AutoScaleMode, System.Enum.GetName(GetType(System.Windows.Forms.AutoScaleMode), Me.AutoScaleMode)))

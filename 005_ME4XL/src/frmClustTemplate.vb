@@ -7,7 +7,6 @@ Public Class frmClustTemplate
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
 
-        Dim objIS As New InstallInfo
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
 
         Dim maxC, maxR As Integer

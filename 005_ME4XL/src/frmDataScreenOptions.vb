@@ -70,7 +70,6 @@ Partial Public Class frmDataScreenOptions
     ''' separator, so it must end with one.
     ''' </summary>
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
-        Dim anInstallInfoOBJ As New InstallInfo
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
         MyBase.OnLoad(e)
 

@@ -67,7 +67,6 @@ Public Class frmDataScreeningDeletePrompt
     End Sub
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
-        Dim info As New InstallInfo
         ' The "Deleting_Variance" topic key set in the designer is looked up in this help file in
         ' the install folder.
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"

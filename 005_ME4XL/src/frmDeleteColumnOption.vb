@@ -48,7 +48,6 @@ Partial Public Class frmDeleteColumnOption
 
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
-        Dim anInstallInfoOBJ As New InstallInfo
 
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
         MyBase.OnLoad(e)

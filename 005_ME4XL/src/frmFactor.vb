@@ -63,7 +63,6 @@ Public Class frmFactor
     End Sub
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-        Dim ii As New InstallInfo()
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) + "MExl.chm"
         MyBase.OnLoad(e)
     End Sub

@@ -15,7 +15,6 @@ Public Class frmGEAnalysis
 
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-        Dim oInstall As InstallInfo = New InstallInfo
         ' The help file is resolved from the install path at load time.
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) + "MExl.chm"
         MyBase.OnLoad(e)

@@ -10,7 +10,6 @@ Public Class frmGESimpleTemplate
 #End Region
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
-        Dim ii As New InstallInfo
         ' Help file path is set here; the designer sets only the topic keyword.
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
         MyBase.OnLoad(e)

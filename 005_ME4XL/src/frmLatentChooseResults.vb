@@ -63,7 +63,6 @@ Public Class frmLatentChooseResults
             Me.scrPanel.Controls.Add(arrResults(i))
         Next
 
-        Dim install As New InstallInfo
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) + "MExl.chm"
     End Sub
 End Class

@@ -37,7 +37,6 @@ Public Class frmMNLAnalysis
     End Sub
 
     Private Sub frmMNLAnalysis_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim MEinf As New InstallInfo
 
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
 

@@ -41,7 +41,6 @@ Public Class frmMNLSimpleTemplate
     End Property
 
     Private Sub frmMNLSimpleTemplate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim me4xl_install As New InstallInfo()
         ' The file name is appended directly, so the returned folder must end with a separator.
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
     End Sub

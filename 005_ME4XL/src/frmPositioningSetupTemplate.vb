@@ -50,7 +50,6 @@ Public Class frmPositioningSetupTemplate
         EnableItems()
     End Sub
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
-        Dim info As New InstallInfo
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
     End Sub
     ''' <summary>

@@ -34,7 +34,6 @@ Public Class frmRAAnalysis
     End Sub
 
     Private Sub frmRAAnalysis_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
-        Dim install As New InstallInfo
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
     End Sub
 End Class

@@ -96,7 +96,6 @@ Public Class frmRAConstraints
 
 
         Next
-        Dim oInstall As New InstallInfo
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) + "MExl.chm"
     End Sub
 

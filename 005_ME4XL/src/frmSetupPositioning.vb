@@ -25,7 +25,6 @@ Public Class frmSetupPositioning
     End Sub
 
     Private Sub frmSetupPositioning_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim p As New InstallInfo
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
 
         OriginalSize = Me.Height

@@ -161,7 +161,6 @@ Public Class usrGETemplateSelHorFactors
      End Sub
 
      Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
-          Dim oInstallInfo As New InstallInfo
 
           HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
           MyBase.OnLoad(e)

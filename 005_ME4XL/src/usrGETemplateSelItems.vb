@@ -238,7 +238,6 @@ Public Class usrGETemplateSelItems
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
 
-        Dim myInstallInfo As InstallInfo = New InstallInfo()
         ' The help keyword set in the designer is looked up in this file under the install path.
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
         MyBase.OnLoad(e)

@@ -186,7 +186,6 @@ Public Class usrGETemplateSelVerFactors
     End Sub
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
-        Dim initHelp As New InstallInfo
         ' Set the custom help file.
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
         MyBase.OnLoad(e)

@@ -164,7 +164,6 @@ Public Class usrGETemplateSelWeights
     End Sub
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
-        Dim ME4XL_info As New InstallInfo
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
         MyBase.OnLoad(e)
     End Sub

@@ -141,7 +141,6 @@ Partial Public Class usrMNLTemplateAlternatives
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
 
-        Dim i As New InstallInfo
         ' The help file is looked up in the install folder.
         Me.HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
         MyBase.OnLoad(e)

@@ -55,7 +55,6 @@ Public Class usrMNLTemplateOptions
 
 #Region "Activate Help"
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-        Dim ii As New InstallInfo
         ' The help file path is known only at run time; the designer sets just the topic.
         HelpProvider4Me.HelpNamespace = InstallInfo.GetPath(False) & "MExl.chm"
         MyBase.OnLoad(e)
