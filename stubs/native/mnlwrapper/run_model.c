@@ -418,7 +418,7 @@ int64_t run_model(int vars, int alts, const char *lstfile, const char *logfile, 
     {
         mn_sol *m = &sols[S - 1];
         int *ord = malloc(sizeof(int) * S), t;
-        double *ps = malloc(sizeof(double) * (S + 1));
+        double *ps = malloc(sizeof(double) * (A + 1));
         for (s = 0; s < S; s++) ord[s] = s;
         for (s = 0; s < S; s++)
             for (t = s + 1; t < S; t++)
