@@ -191,6 +191,22 @@ Public Class MNLTests
         Next
     End Sub
 
+    ' The last of four observations chose none of the three alternatives: like any such
+    ' observation, it gets the "No Choice" dummy alternative.
+    <Fact>
+    Public Sub ALastObservationWithoutAChoiceGetsTheNoChoiceDummy()
+        Dim ws = SimpleTemplate(4, 1, 3, 1)
+        ws.Range("E4").Value = "Price"
+        For row = 5 To 16
+            ws.Cells(row, 4).Value = If(row = 5 OrElse row = 9 OrElse row = 13, 1, 0)
+            ws.Cells(row, 5).Value = row Mod 4
+        Next
+        RunAnalysis(1, "'Customer Choice Template'!$B$4:$E$16", 0)
+        Assert.Equal(0, _ui.Pending)
+        Dim est = DirectCast(_app.ActiveWorkbook.Worksheets("Estimation"), Excel.Worksheet)
+        Assert.Equal("Dummy (No Choice) probability", est.Range("F4").Value)
+    End Sub
+
     <Fact>
     Public Sub TwoChoicesInOneCaseAreRefused()
         Dim ws = SimpleTemplate(3, 1, 3, 1)
