@@ -167,6 +167,23 @@ Public Class ConjointTests
         End Using
     End Sub
 
+    ' A blank level closes its own attribute's list, which stays with that attribute when the
+    ' study design's attributes are moved or deleted.
+    <Fact>
+    Public Sub ABlankLevelStaysWithItsAttributeWhenAttributesMoveOrGo()
+        Dim moved As New ConjointLib.StudyDesign()
+        moved.AddAttribute("Price", 0) : moved.AddAttribute("Brand", 0)
+        moved.AddLevel(0, "")
+        moved.AttributeDown(0)
+        Assert.True(moved.AddLevel(0, "Alpha"))
+        Assert.False(moved.AddLevel(1, "$10"))
+        Dim deleted As New ConjointLib.StudyDesign()
+        deleted.AddAttribute("Price", 0) : deleted.AddAttribute("Brand", 0)
+        deleted.AddLevel(0, "")
+        deleted.AttributeDelete(0)
+        Assert.True(deleted.AddLevel(0, "Alpha"))
+    End Sub
+
     <Fact>
     Public Sub DataCollectionWritesAMainEffectsDesignOfBundles()
         Using ui As New UiDriver()
