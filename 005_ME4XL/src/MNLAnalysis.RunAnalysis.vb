@@ -476,6 +476,9 @@ Partial Public Class MNLAnalysis
                     Trace.Flush()
 
                     ' These names are overwritten on every run.
+                    If (File.Exists(sChoiceFile)) Then File.Delete(sChoiceFile)
+                    If (File.Exists(sTmpLogFile)) Then File.Delete(sTmpLogFile)
+                    If (File.Exists(sSummaryFile)) Then File.Delete(sSummaryFile)
                     sChoiceFile = Path.GetTempFileName()
                     sTmpLogFile = Path.GetTempFileName()
                     sSummaryFile = Path.GetTempFileName()
@@ -608,7 +611,7 @@ Partial Public Class MNLAnalysis
 
                     ' finding the mean part worths
                     For iColNo = 0 To _iVariables - 1
-                        For iRowNo = 0 To If(myFrmMNLAnalysis.chk_MoreAlternatives.Checked, _iAlternatives - 1, 1)
+                        For iRowNo = 0 To _iAlternatives - 1
                             ' An alternative that was never chosen has a count of 0, so its means
                             ' become NaN (0 / 0 in Double division).
                             daSegCatUtilMean(iRowNo, iColNo) /= iNoOfAlternatives(iRowNo)
