@@ -171,7 +171,6 @@ Partial Public Class ConjointUtility
                 End If
 
             Catch ex As Exception
-                MyDialog.Dispose()
                 Exit Sub
             End Try
 
@@ -195,7 +194,6 @@ Partial Public Class ConjointUtility
 
             ' Read in the design
             If Not CopyFromRangeToStudyDesign(myStudyDesign, rangeToGetDesignFrom, MyDialog.cbIncludeOrdering.Checked) Then
-                MyDialog.Dispose()
                 Exit Sub
             End If
 
@@ -211,13 +209,11 @@ Partial Public Class ConjointUtility
                         rangeToGetOrderingFromObject = applicationObject.InputBox(myprompt, "Conjoint Analysis", "=" & rangeToGetOrderingFromString, , , , , 8)
                     End If
                 Catch ex As Exception
-                    MyDialog.Dispose()
                     Exit Sub
                 End Try
 
                 ' Read in the ordering
                 If Not CopyFromRangeToStudyDesignOrdering(myStudyDesign, rangeToGetOrderingFromObject) Then
-                    MyDialog.Dispose()
                     Exit Sub
                 End If
             End If
@@ -225,7 +221,6 @@ Partial Public Class ConjointUtility
             ' Check the design for any problems
             If Not myStudyDesign.IsValid Then
                 MsgBox(myStudyDesign.getDiag)
-                MyDialog.Dispose()
                 Exit Sub
             End If
 
@@ -282,8 +277,8 @@ Partial Public Class ConjointUtility
         End If
 
         Finally
-        ' Every early exit above disposes the dialog itself; this covers the normal path, a
-        ' cancelled dialog and any error.
+        ' Disposes the dialog on every way out: the normal path, a cancelled dialog, an early exit
+        ' and any error.
         MyDialog.Dispose()
         End Try
 
