@@ -45,7 +45,7 @@ Partial Class usrLCVariables
         'cmbType
         '
         Me.cmbType.FormattingEnabled = True
-        Me.cmbType.Items.AddRange(New Object() {"Real Scalar", "Real Continuous", "Discrete"})
+        Me.cmbType.Items.AddRange(New Object() {"Real Scalar", "Real Continuous", "Discrete", "Ignore"})
         Me.cmbType.Location = New System.Drawing.Point(82, 3)
         Me.cmbType.Name = "cmbType"
         Me.cmbType.Size = New System.Drawing.Size(87, 21)
