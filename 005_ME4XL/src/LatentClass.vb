@@ -1251,8 +1251,15 @@ Public Class LatentClass
         ' is the class slot and the second the respondent row. Passing element (0, 0) ByRef gives
         ' the DLL the start of the whole block.
         probabilities = New Double(_maxClasses, _rowCount - 1) {}
-        autoclass_nasa_wrapper(22, tfn & ".results-bin", tfn & ".search", tfn _
+        ' As with the search, only a return of 1 counts as success. Any other code is shown and
+        ' thrown, so no report is built from the unfilled probabilities.
+        Dim ret As Integer = autoclass_nasa_wrapper(22, tfn & ".results-bin", tfn & ".search", tfn _
                                      & ".r-params", "", DLLpath, retCode, probabilities(0, 0))
+        If ret <> 1 Then
+            Dim str As String = AutoClassException(ret)
+            MessageBox.Show(str, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Throw New ApplicationException(str)
+        End If
 
     End Sub
 

@@ -314,6 +314,26 @@ Public Class ClusterTests
             Next
             Assert.NotNull(res.Cells.Find("Confusion Matrix"))
             Assert.Null(res.Cells.Find("Noise"))
+
+            ' With no solution chosen the report step fails: its message is shown and no results
+            ' workbook is added.
+            Dim books As Integer = host.App.Workbooks.Count
+            ws.Activate()
+            AnswerRange(ui, "$A$1:$C$31")
+            ui.Answer(Of ME4XL.frmLatentClass)(Sub(f)
+                                                 UiDriver.Find(Of CheckBox)(f, "chkNumSeg").Checked = True
+                                                 UiDriver.Find(Of NumericUpDown)(f, "numSeg").Value = 2
+                                                 UiDriver.Find(Of Button)(f, "OK_Button").PerformClick()
+                                             End Sub)
+            ui.Answer(Of ME4XL.frmLatentChooseResults)(Sub(f)
+                                                         UiDriver.Find(Of CheckBox)(f, "chkReport").Checked = False
+                                                         UiDriver.Find(Of Button)(f, "OK_Button").PerformClick()
+                                                     End Sub)
+            ui.AnswerMessage()
+            host.Click("clustLatentCommandBarButton_Click")
+            Assert.Equal(0, ui.Pending)
+            Assert.StartsWith("Exception 1: ", ui.Messages.Single().Trim())
+            Assert.Equal(books, host.App.Workbooks.Count)
         End Using
     End Sub
 
