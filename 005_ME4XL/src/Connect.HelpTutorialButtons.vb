@@ -180,11 +180,9 @@ Partial Public Class Connect
             Trace.Flush()
         End Try
 
-        'The following doesn't fail when in edit mode, but is enough to get the error message when the host application is Visio.
+        'The following doesn't fail when in edit mode, so it only traces the host's state: once Interactive has failed, the command is canceled.
         Try
             applicationObject.ReferenceStyle = applicationObject.ReferenceStyle
-            ok = True
-            Return ok
         Catch ex As Exception
             Trace.WriteLine("    CheckExcelInEditMode:  Fail on Reference Style")
             Trace.WriteLine(ex.ToString)
