@@ -49,6 +49,7 @@ Public Class usrLCVariables
             Me.lblParam2.Visible = False
             Me.txtParam2.Visible = False
             brain.dType(iNum) = LatentClass.DataType.Ignore
+            brain.mType(iNum) = LatentClass.ModelType.Ignore
         ElseIf Me.cmbType.SelectedItem = "Discrete" Then
             Me.lblParam1.Visible = True
             Me.txtParam1.Visible = True

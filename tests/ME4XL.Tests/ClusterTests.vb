@@ -259,7 +259,7 @@ Public Class ClusterTests
             ' Thirty respondents: the first fifteen low on both variables, the rest high; a
             ' discrimination variable follows the groups.
             Dim ws As Excel.Worksheet = host.App.Workbooks.Add().Sheets(1)
-            ws.Range("A1").Value = "ID" : ws.Range("B1").Value = "Price" : ws.Range("C1").Value = "Quality" : ws.Range("D1").Value = "Noise"
+            ws.Range("A1").Value = "ID" : ws.Range("B1").Value = "Price" : ws.Range("C1").Value = "Quality" : ws.Range("D1").Value = "Gender"
             ws.Range("E1").Value = "ID" : ws.Range("F1").Value = "Age" : ws.Range("G1").Value = "Income"
             For i = 0 To 29
                 Dim hi = i >= 15
@@ -267,7 +267,7 @@ Public Class ClusterTests
                 ws.Cells(2 + i, 1).Value = "R" & (i + 1)
                 ws.Cells(2 + i, 2).Value = If(hi, 8.0, 2.0) + wobble
                 ws.Cells(2 + i, 3).Value = If(hi, 7.0, 3.0) - wobble / 2
-                ws.Cells(2 + i, 4).Value = (i * 5) Mod 7
+                ws.Cells(2 + i, 4).Value = If(i Mod 3 = 0, "M", "F")
                 ws.Cells(2 + i, 5).Value = "R" & (i + 1)
                 ws.Cells(2 + i, 6).Value = If(hi, 50.0, 25.0) + (i * 13) Mod 9
                 ws.Cells(2 + i, 7).Value = 40.0 + (i * 17) Mod 23
@@ -276,7 +276,7 @@ Public Class ClusterTests
             ws.Range("B2").Value = Nothing
             AnswerRange(ui, "$A$1:$D$31")
             ui.Answer(Of ME4XL.frmLatentClass)(Sub(f)
-                                                 ' Noise is left out of the model.
+                                                 ' Gender, a text column, is left out of the model.
                                                  UiDriver.Find(Of ComboBox)(UiDriver.AllControls(f).OfType(Of ME4XL.usrLCVariables).Last(), "cmbType").SelectedItem = "Ignore"
                                                  UiDriver.Find(Of CheckBox)(f, "chkNumSeg").Checked = True
                                                  UiDriver.Find(Of NumericUpDown)(f, "numSeg").Value = 2
@@ -313,7 +313,7 @@ Public Class ClusterTests
                 Assert.Equal(If(i < 15, first, 3 - first), CInt(members.Offset(1 + i, 0).Value))
             Next
             Assert.NotNull(res.Cells.Find("Confusion Matrix"))
-            Assert.Null(res.Cells.Find("Noise"))
+            Assert.Null(res.Cells.Find("Gender"))
 
             ' With no solution chosen the report step fails: its message is shown and no results
             ' workbook is added.
