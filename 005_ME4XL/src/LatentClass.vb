@@ -423,9 +423,11 @@ Public Class LatentClass
                 "Please select Discriminant Data." & ControlChars.Cr & ControlChars.Cr & "The first column should contain numerical data." & ControlChars.Cr & ControlChars.Cr & "The first row should contain discriminant variable names.", Default:=discRange, HelpFile:=helpfn, HelpContextID:=tssn, Type:=8)
         End If
 
-        ' Clearing bDiscrim is how a cancelled selection is signalled to the caller.
+        ' Clearing bDiscrim is how a cancelled selection is signalled to the caller, which goes on
+        ' without discrimination.
         If Not IsReference(InRange) Then
             bDiscrim = False
+            Exit Sub
         Else
             If bSaveSettings Then
                 seg.SetDefaultDiscriminationRange(xlApp.ActiveWorkbook, InRange)
@@ -538,6 +540,11 @@ Public Class LatentClass
         ' FillSolutionSizes(cls) must have run to fill them.
         LATENT_DISCRM(badDisc, ret, _theDiscDatFile, diaFN, diagFile, _
                 numRows, numAttr, numSeg, sig, ClassId, fOutput, gp(0), offsets(0))
+        ' A failed analysis leaves no diagnostics to read, so its code is shown and thrown.
+        If badDisc <> 0 Then
+            MsgBox(FortranErrorDat.ToString(CInt(badDisc)), MsgBoxStyle.Exclamation, "Marketing Engineering for Excel Error")
+            Throw New ApplicationException(FortranErrorDat.ToString(CInt(badDisc)))
+        End If
 
         Me.CreateDiscData(diagFile, cls)
 
@@ -1337,8 +1344,9 @@ Public Class LatentClass
     Public Function CanRunDisc(ByVal cls As Integer) As Boolean
         Dim ns As Integer
         ns = _skipList(cls + 1) - _skipList(cls)
-        ' This checks the class count of the solution (at most 9) and throws above that.
-        If (ns <= 9) Then Return True Else Throw New Exception("Is Latent Class allowed to run Discrimination with more than 9 variables?")
+        ' This checks the class count of the solution (at most 9); a larger solution is reported
+        ' without discrimination.
+        If (ns <= 9) Then Return True Else Return False
     End Function
 
     Private Sub WriteSParams(ByRef fn As String)
@@ -1648,6 +1656,8 @@ Public Class LatentClass
         Dim dtmp As Object
         For r As Integer = 0 To _rowCount - 1
             dtmp = _dataRng.Cells(_dRowIdx + r + 1, _dColIdx + i + 1).Value
+            ' A blank cell is missing data, not a level.
+            If dtmp Is Nothing Then Continue For
             ' Should this sequence be sorted or should it follow 
             ' the data order.
             If dictionary(i) Is Nothing Then

@@ -315,6 +315,52 @@ Public Class ClusterTests
             Assert.NotNull(res.Cells.Find("Confusion Matrix"))
             Assert.Null(res.Cells.Find("Gender"))
 
+            ' Gender coded 1 (M) and 2 (F) and set to Discrete, with R4's left blank; the
+            ' discrimination prompt is cancelled, so the run goes on without discrimination.
+            ws.Activate()
+            For i = 0 To 29
+                ws.Cells(2 + i, 4).Value = If(i Mod 3 = 0, 1, 2)
+            Next
+            ws.Range("D5").Value = Nothing
+            AnswerRange(ui, "$A$1:$D$31")
+            ui.Answer(Of ME4XL.frmLatentClass)(Sub(f)
+                                                 UiDriver.Find(Of ComboBox)(UiDriver.AllControls(f).OfType(Of ME4XL.usrLCVariables).Last(), "cmbType").SelectedItem = "Discrete"
+                                                 UiDriver.Find(Of CheckBox)(f, "chkNumSeg").Checked = True
+                                                 UiDriver.Find(Of NumericUpDown)(f, "numSeg").Value = 2
+                                                 UiDriver.Find(Of CheckBox)(f, "chkDiscrim").Checked = True
+                                                 UiDriver.Find(Of Button)(f, "OK_Button").PerformClick()
+                                             End Sub)
+            ui.AnswerNamed("RangeInputDialog", Sub(f) UiDriver.Find(Of Button)(f, "btnCancel").PerformClick())
+            ui.Answer(Of ME4XL.frmLatentChooseResults)(Sub(f) UiDriver.Find(Of Button)(f, "OK_Button").PerformClick())
+            host.Click("clustLatentCommandBarButton_Click")
+            Assert.Equal(0, ui.Pending)
+            Assert.Empty(ui.Messages)
+            res = host.App.ActiveWorkbook.Sheets(1)
+            Dim gender As Excel.Range = res.Cells.Find("Gender")
+            Assert.Equal("1", CStr(gender.Offset(1, 0).Value))
+            Assert.Equal(9 / 29, CDbl(gender.Offset(1, 1).Value), 6)
+            Assert.Null(res.Cells.Find("Confusion Matrix"))
+
+            ' Discrimination by Age and twice Age: the discriminant analysis fails, and its message
+            ' is shown.
+            ws.Activate()
+            For i = 0 To 29
+                ws.Cells(2 + i, 8).Value = 2 * CDbl(ws.Cells(2 + i, 6).Value)
+            Next
+            AnswerRange(ui, "$A$1:$C$31")
+            ui.Answer(Of ME4XL.frmLatentClass)(Sub(f)
+                                                 UiDriver.Find(Of CheckBox)(f, "chkNumSeg").Checked = True
+                                                 UiDriver.Find(Of NumericUpDown)(f, "numSeg").Value = 2
+                                                 UiDriver.Find(Of CheckBox)(f, "chkDiscrim").Checked = True
+                                                 UiDriver.Find(Of Button)(f, "OK_Button").PerformClick()
+                                             End Sub)
+            AnswerRange(ui, "$E$1:$H$31")
+            ui.Answer(Of ME4XL.frmLatentChooseResults)(Sub(f) UiDriver.Find(Of Button)(f, "OK_Button").PerformClick())
+            ui.AnswerMessage()
+            host.Click("clustLatentCommandBarButton_Click")
+            Assert.Equal(0, ui.Pending)
+            Assert.Contains("highly collinear", ui.Messages.Single())
+
             ' With no solution chosen the report step fails: its message is shown and no results
             ' workbook is added.
             Dim books As Integer = host.App.Workbooks.Count
@@ -332,7 +378,7 @@ Public Class ClusterTests
             ui.AnswerMessage()
             host.Click("clustLatentCommandBarButton_Click")
             Assert.Equal(0, ui.Pending)
-            Assert.StartsWith("Exception 1: ", ui.Messages.Single().Trim())
+            Assert.StartsWith("Exception 1: ", ui.Messages.Last().Trim())
             Assert.Equal(books, host.App.Workbooks.Count)
         End Using
     End Sub
