@@ -177,8 +177,9 @@ Partial Public Class ConjointUtility
             firstRevenueCell.Offset(-1, -1), _
             firstRevenueCell.Offset(study.getNumAttributes() - 1, numLevels - 1)))
 
-        ' The caller gets the first attribute-name cell, to the left of the first grid row.
-        startingCell = firstRevenueCell.Offset(0, -1)
+        ' Like the other template writers, the caller gets the saved block one column to the left,
+        ' so the next block starts two blank rows below the grid.
+        startingCell = sheet.Range(firstRevenueCell.Offset(-1, -1), firstRevenueCell.Offset(study.getNumAttributes() - 1, numLevels - 1)).Offset(0, -1)
         Return startingCell
 
 

@@ -331,6 +331,9 @@ Public Class ConjointTests
             EstimatePartWorths(ui, h, "rbRatings", 3)
             AnalysisTemplate(ui, h, True)
             Dim ws As Excel.Worksheet = h.App.ActiveWorkbook.Sheets(1)
+            ' Below the revenue title: three note rows, the level header, three attribute rows and two
+            ' blank rows, then the part worths.
+            Assert.Equal(CInt(ws.Cells.Find("Revenue Potentials").Row) + 10, CInt(ws.Cells.Find("Respondents' Preference Partworths").Row))
             For r = 1 To 40
                 For c = 1 To 12
                     If CStr(ws.Cells(r, c).Value) Like "Enter incremental revenue*" Then ws.Cells(r, c).Value = 5
