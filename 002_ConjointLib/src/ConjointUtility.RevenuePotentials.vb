@@ -171,15 +171,16 @@ Partial Public Class ConjointUtility
         End With
 
 
+        Dim savedBlock As Excel.Range = sheet.Range( _
+            firstRevenueCell.Offset(-1, -1), _
+            firstRevenueCell.Offset(study.getNumAttributes() - 1, numLevels - 1))
         ' The application is late-bound, so ActiveWorkbook is resolved at run time and is not
         ' checked before this call.
-        WriteRangeToHiddenSheet(applicationObject.ActiveWorkbook(), "revenue potential", sheet.Range( _
-            firstRevenueCell.Offset(-1, -1), _
-            firstRevenueCell.Offset(study.getNumAttributes() - 1, numLevels - 1)))
+        WriteRangeToHiddenSheet(applicationObject.ActiveWorkbook(), "revenue potential", savedBlock)
 
         ' Like the other template writers, the caller gets the saved block one column to the left,
         ' so the next block starts two blank rows below the grid.
-        startingCell = sheet.Range(firstRevenueCell.Offset(-1, -1), firstRevenueCell.Offset(study.getNumAttributes() - 1, numLevels - 1)).Offset(0, -1)
+        startingCell = savedBlock.Offset(0, -1)
         Return startingCell
 
 

@@ -542,8 +542,9 @@ Public Class LatentClass
                 numRows, numAttr, numSeg, sig, ClassId, fOutput, gp(0), offsets(0))
         ' A failed analysis leaves no diagnostics to read, so its code is shown and thrown.
         If badDisc <> 0 Then
-            MsgBox(FortranErrorDat.ToString(CInt(badDisc)), MsgBoxStyle.Exclamation, "Marketing Engineering for Excel Error")
-            Throw New ApplicationException(FortranErrorDat.ToString(CInt(badDisc)))
+            Dim str As String = FortranErrorDat.ToString(CInt(badDisc))
+            MsgBox(str, MsgBoxStyle.Exclamation, "Marketing Engineering for Excel Error")
+            Throw New ApplicationException(str)
         End If
 
         Me.CreateDiscData(diagFile, cls)
