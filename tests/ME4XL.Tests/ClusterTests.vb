@@ -251,6 +251,18 @@ Public Class ClusterTests
         End Using
     End Sub
 
+    ' Answers the latent class options: at most two classes, the last variable's type (Nothing
+    ' keeps it) and whether discrimination data follow.
+    Private Shared Sub TwoClasses(ByVal ui As UiDriver, ByVal lastType As String, ByVal discrim As Boolean)
+        ui.Answer(Of ME4XL.frmLatentClass)(Sub(f)
+                                             If lastType IsNot Nothing Then UiDriver.Find(Of ComboBox)(UiDriver.AllControls(f).OfType(Of ME4XL.usrLCVariables).Last(), "cmbType").SelectedItem = lastType
+                                             UiDriver.Find(Of CheckBox)(f, "chkNumSeg").Checked = True
+                                             UiDriver.Find(Of NumericUpDown)(f, "numSeg").Value = 2
+                                             UiDriver.Find(Of CheckBox)(f, "chkDiscrim").Checked = discrim
+                                             UiDriver.Find(Of Button)(f, "OK_Button").PerformClick()
+                                         End Sub)
+    End Sub
+
     <Fact>
     Public Sub RunLatentClassFindsTheTwoGroupsAndReportsThem()
         AddInHost.TutorialReminders("all")
@@ -323,13 +335,7 @@ Public Class ClusterTests
             Next
             ws.Range("D5").Value = Nothing
             AnswerRange(ui, "$A$1:$D$31")
-            ui.Answer(Of ME4XL.frmLatentClass)(Sub(f)
-                                                 UiDriver.Find(Of ComboBox)(UiDriver.AllControls(f).OfType(Of ME4XL.usrLCVariables).Last(), "cmbType").SelectedItem = "Discrete"
-                                                 UiDriver.Find(Of CheckBox)(f, "chkNumSeg").Checked = True
-                                                 UiDriver.Find(Of NumericUpDown)(f, "numSeg").Value = 2
-                                                 UiDriver.Find(Of CheckBox)(f, "chkDiscrim").Checked = True
-                                                 UiDriver.Find(Of Button)(f, "OK_Button").PerformClick()
-                                             End Sub)
+            TwoClasses(ui, "Discrete", True)
             ui.AnswerNamed("RangeInputDialog", Sub(f) UiDriver.Find(Of Button)(f, "btnCancel").PerformClick())
             ui.Answer(Of ME4XL.frmLatentChooseResults)(Sub(f) UiDriver.Find(Of Button)(f, "OK_Button").PerformClick())
             host.Click("clustLatentCommandBarButton_Click")
@@ -348,12 +354,7 @@ Public Class ClusterTests
                 ws.Cells(2 + i, 8).Value = 2 * CDbl(ws.Cells(2 + i, 6).Value)
             Next
             AnswerRange(ui, "$A$1:$C$31")
-            ui.Answer(Of ME4XL.frmLatentClass)(Sub(f)
-                                                 UiDriver.Find(Of CheckBox)(f, "chkNumSeg").Checked = True
-                                                 UiDriver.Find(Of NumericUpDown)(f, "numSeg").Value = 2
-                                                 UiDriver.Find(Of CheckBox)(f, "chkDiscrim").Checked = True
-                                                 UiDriver.Find(Of Button)(f, "OK_Button").PerformClick()
-                                             End Sub)
+            TwoClasses(ui, Nothing, True)
             AnswerRange(ui, "$E$1:$H$31")
             ui.Answer(Of ME4XL.frmLatentChooseResults)(Sub(f) UiDriver.Find(Of Button)(f, "OK_Button").PerformClick())
             ui.AnswerMessage()
@@ -366,11 +367,7 @@ Public Class ClusterTests
             Dim books As Integer = host.App.Workbooks.Count
             ws.Activate()
             AnswerRange(ui, "$A$1:$C$31")
-            ui.Answer(Of ME4XL.frmLatentClass)(Sub(f)
-                                                 UiDriver.Find(Of CheckBox)(f, "chkNumSeg").Checked = True
-                                                 UiDriver.Find(Of NumericUpDown)(f, "numSeg").Value = 2
-                                                 UiDriver.Find(Of Button)(f, "OK_Button").PerformClick()
-                                             End Sub)
+            TwoClasses(ui, Nothing, False)
             ui.Answer(Of ME4XL.frmLatentChooseResults)(Sub(f)
                                                          UiDriver.Find(Of CheckBox)(f, "chkReport").Checked = False
                                                          UiDriver.Find(Of Button)(f, "OK_Button").PerformClick()
